@@ -1,0 +1,68 @@
+Imports System.IO
+Imports PostInst.Sytaza.ADO
+Imports PostInst.Sistema.BaseDatos
+
+Namespace Instalacion
+Module modInstalacionGeneral
+    Public Const EWX_LogOff As Long = 0
+    Public Const EWX_SHUTDOWN As Integer = 1
+    Public Const EWX_REBOOT As Integer = 2
+    Public Const EWX_FORCE As Integer = 4
+
+    Public Declare Ansi Function ExitWindows Lib "User32" Alias "ExitWindowsEx" (ByVal dwOptions As Long, ByVal dwReserved As Long) As Long
+
+    Public _RUTA_EJECUTABLE As String = ""
+    Public _RUTA_INSTALACION As String = ""
+    Public _RUTA_POST_INSTALADOR As String = ""
+    Public _RUTA_COMPONENTES As String = ""
+    Public _CARPETA_MENU_INICIO As String = "Qclinicas"
+
+    Public _NECESITA_REINICIAR As Boolean = False
+
+#Region "Funciones"
+    Public Sub CrearVariablesGlobales()
+        _RUTA_POST_INSTALADOR = Application.StartupPath
+
+        Dim posicion As Integer = _RUTA_POST_INSTALADOR.LastIndexOf("\")
+        If posicion > 0 Then
+            _RUTA_INSTALACION = _RUTA_POST_INSTALADOR.Substring(0, posicion)
+        Else
+            _RUTA_INSTALACION = _RUTA_POST_INSTALADOR
+        End If
+
+        _RUTA_EJECUTABLE = _RUTA_INSTALACION + "\Qclinicas.exe"
+        _RUTA_COMPONENTES = _RUTA_INSTALACION + "\componentes"
+        _RUTA_SQLITE = _RUTA_INSTALACION + "\Settings\config.sqlite"
+
+        CrearDirectorioDestino()
+    End Sub
+
+    Private Sub CrearDirectorioDestino()
+        If Directory.Exists(_RUTA_COMPONENTES) = False Then
+            Try
+                Directory.CreateDirectory(_RUTA_COMPONENTES)
+            Catch ex As Exception
+            End Try
+        End If
+    End Sub
+
+    Public Function GuardarConfiguracion(ByVal eConfiguracion As strConfiguracionBBDD) As Boolean
+        Try
+            cConfiguracionBase(Of cConfiguracion).Instancia.Cargar(1)
+            With cConfiguracionBase(Of cConfiguracion).Instancia
+                .BBDDServidor = eConfiguracion.Servidor
+                .BBDDPuerto = CInt(eConfiguracion.Puerto)
+                .BBDDNombre = eConfiguracion.BBDD
+                .BBDDUsuario = eConfiguracion.Usuario
+                .BBDDPassword = eConfiguracion.Clave
+            End With
+            cConfiguracionBase(Of cConfiguracion).Instancia.Guardar()
+        Catch ex As Exception
+            Return False
+        End Try
+
+        Return True
+    End Function
+#End Region
+End Module
+End Namespace

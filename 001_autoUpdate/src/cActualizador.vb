@@ -96,7 +96,7 @@ Public Class cActualizador
         Try
             If (Application.ProductName.ToUpper.Trim = "AUTOUPDATE") Then
                 iLaRutaAutoUpdate = Application.StartupPath
-                Dim _pos As Integer = Application.StartupPath.LastIndexOf("\")
+                Dim _pos As Integer = Application.StartupPath.LastIndexOf(IO.Path.DirectorySeparatorChar)
                 If _pos > 0 Then
                     iLaRutaAplicacion = Application.StartupPath.Substring(0, _pos)
                 Else
@@ -857,7 +857,7 @@ Public Class cActualizador
         rutaApp = ""
         If Application.ProductName.ToUpper.Trim = "AUTOUPDATE" Then
             rutaComplemento = Application.StartupPath
-            Dim _pos As Integer = Application.StartupPath.LastIndexOf("\")
+            Dim _pos As Integer = Application.StartupPath.LastIndexOf(IO.Path.DirectorySeparatorChar)
             If _pos > 0 Then
                 rutaApp = Application.StartupPath.Substring(0, _pos)
             Else

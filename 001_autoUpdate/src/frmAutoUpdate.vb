@@ -65,6 +65,7 @@ Public Class frmAutoUpdate
     Private Sub frmAutoUpdate_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         seActivaDebug()
+        Instalacion.modInstalacionGeneral.CrearVariablesGlobales()
 
         ' IMPORTANTE: Inicializamos la presentación del programa
         SytazaPresentacion.mostrarBordes(Me, Color.FromArgb(83, 83, 83))
@@ -143,7 +144,7 @@ Public Class frmAutoUpdate
 
             If (Application.ProductName.ToUpper.Trim = "AUTOUPDATE") Then
                 extrictoAutoUpdate = Application.StartupPath
-                Dim PosUltimaBarra As Integer = Application.StartupPath.LastIndexOf("\")
+                Dim PosUltimaBarra As Integer = Application.StartupPath.LastIndexOf(IO.Path.DirectorySeparatorChar)
                 If (PosUltimaBarra > 0) Then
 
                     ' La quitamos

@@ -22,7 +22,7 @@ Module modInstalacionGeneral
     Public Sub CrearVariablesGlobales()
 
         _RUTA_POST_INSTALADOR = Application.StartupPath
-        Dim Pos As Integer = _RUTA_POST_INSTALADOR.LastIndexOf("\")
+        Dim Pos As Integer = _RUTA_POST_INSTALADOR.LastIndexOf(IO.Path.DirectorySeparatorChar)
         If Pos > 0 Then
             _RUTA_INSTALACION = _RUTA_POST_INSTALADOR.Substring(0, Pos)
         Else

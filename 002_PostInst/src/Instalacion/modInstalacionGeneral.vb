@@ -23,7 +23,7 @@ Module modInstalacionGeneral
     Public Sub CrearVariablesGlobales()
         _RUTA_POST_INSTALADOR = Application.StartupPath
 
-        Dim posicion As Integer = _RUTA_POST_INSTALADOR.LastIndexOf("\")
+        Dim posicion As Integer = _RUTA_POST_INSTALADOR.LastIndexOf(IO.Path.DirectorySeparatorChar)
         If posicion > 0 Then
             _RUTA_INSTALACION = _RUTA_POST_INSTALADOR.Substring(0, posicion)
         Else

@@ -1,0 +1,61 @@
+Imports autoUpdate
+Imports autoUpdate.Instalacion
+Imports ICSharpCode.SharpZipLib.Zip
+Imports Microsoft.Win32
+
+Public Class Actualizador
+
+    Private Const CLAVE_ACCESS As String = "SOFTWARE\Microsoft\Office\14.0\Access Connectivity Engine"
+
+    ''' <summary>AU1: the update run, as the user starts autoUpdate.exe from &lt;app&gt;/AutoUpdate.</summary>
+    <Fact>
+    Public Sub ElProgramaAplicaLaActualizacionPreparada()
+        Dim app As String = Nueva()
+        Dim programa As String = Path.Combine(app, "AutoUpdate")
+        Directory.CreateDirectory(programa)
+        For Each fichero As String In Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory)
+            File.Copy(fichero, Path.Combine(programa, Path.GetFileName(fichero)))
+        Next
+        Registry.LocalMachine.CreateSubKey(CLAVE_ACCESS & "\InstallRoot").Close()
+        Root().ejecutarCONSULTA("UPDATE Usuarios SET seActualizo = 0")
+
+        Dim ok As String = Path.Combine(app, "Update", "OK")
+        Directory.CreateDirectory(ok)
+        Dim marca As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Marca.exe")
+        Using zip As ZipFile = ZipFile.Create(Path.Combine(ok, "update.zip"))
+            zip.BeginUpdate()
+            zip.Add(Path.Combine(programa, "autoUpdate.exe.config"), "sub/a.txt")
+            zip.Add(Path.Combine(programa, "autoUpdate.exe.config"), "sub/b.txt")
+            zip.Add(marca, "postUpdate.exe")
+            zip.Add(marca, "Qclinicas.exe")
+            zip.CommitUpdate()
+        End Using
+
+        Using p As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(programa, "autoUpdate.exe") & """") With {.UseShellExecute = False})
+            Assert.True(p.WaitForExit(90000))
+        End Using
+        Threading.Thread.Sleep(2000)
+
+        Assert.True(File.Exists(Path.Combine(app, "sub", "a.txt")))
+        Assert.True(File.Exists(Path.Combine(app, "sub", "b.txt")))
+        Assert.True(File.Exists(Path.Combine(app, "postUpdate.exe.marca")))
+        Assert.False(File.Exists(Path.Combine(app, "postUpdate.exe")))
+        Assert.False(File.Exists(Path.Combine(ok, "update.zip")))
+        Assert.True(File.Exists(Path.Combine(app, "Qclinicas.exe.marca")))
+        Assert.Equal(1L, Root().obtenerValor_1_1("SELECT MIN(seActualizo) FROM Usuarios"))
+    End Sub
+
+    ''' <summary>The Access engine missing: downloaded, checked against its .crc, installed.</summary>
+    <Fact>
+    Public Sub LasDependenciasInstalanElMotorDeAccess()
+        Registry.LocalMachine.DeleteSubKeyTree(CLAVE_ACCESS, False)
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Instalador.exe"),
+                  Path.Combine(Servidor("descargas.example"), "descargas", "componentes", "AceRedist_32.msi"), True)
+        modInstalacionGeneral._RUTA_COMPONENTES = Nueva()
+
+        Assert.False(ACCESS.modAccess.EstaInstalado())
+        Assert.True(cActualizador.functionDependencias())
+        Assert.True(ACCESS.modAccess.EstaInstalado())
+    End Sub
+
+End Class

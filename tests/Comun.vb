@@ -24,32 +24,57 @@ Friend Module Comun
         File.WriteAllText(fichero, elContenido)
     End Sub
 
+    ''' <summary>Root on the test database (cActualizador rewrites the module's own settings).</summary>
     Function Root() As cComandoSQL_MySQL
-        Return New cComandoSQL_MySQL(autoUpdate.Sistema.BaseDatos.modSistema_BaseDatos._BASE_DATOS_ROOT)
+        Return New cComandoSQL_MySQL(New autoUpdate.Sytaza.ADO.strConfiguracionBBDD With {.BBDD = "QFISIO", .Servidor = "127.0.0.1", .Puerto = "3336",
+            .Usuario = "root", .Clave = autoUpdate.Sistema.BaseDatos.modSistema_BaseDatos._BASE_DATOS_ROOT_PASS, .TimeOut = "30"})
     End Function
 
-    ''' <summary>Once a form that cumple is open, runs accion on it (from a timer of this thread).</summary>
-    Sub AlAbrirse(ByVal cumple As Func(Of Form, Boolean), ByVal accion As Action(Of Form))
+    ''' <summary>
+    ''' Until the returned timer is disposed, runs accion once on each open form that cumple (from a
+    ''' timer of this thread, so while the code under test shows its dialogs).
+    ''' </summary>
+    Function AlAbrirse(ByVal cumple As Func(Of Form, Boolean), ByVal accion As Action(Of Form)) As Timer
+        Dim vistos As New HashSet(Of Form)
         Dim reloj As New Timer With {.Interval = 200}
         AddHandler reloj.Tick, Sub()
-                                   For Each f As Form In Application.OpenForms
-                                       If cumple(f) Then
-                                           reloj.Stop()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                       If Not vistos.Contains(f) AndAlso cumple(f) Then
+                                           vistos.Add(f)
                                            accion(f)
-                                           Return
                                        End If
                                    Next
                                End Sub
         reloj.Start()
-    End Sub
+        Return reloj
+    End Function
+
+    ''' <summary>Answers each message box titled titulo with its button boton, keeping its texts.</summary>
+    Function Responder(ByVal titulo As String, ByVal boton As String, Optional ByVal textos As List(Of String) = Nothing) As Timer
+        Return AlAbrirse(Function(f) f.Text = titulo,
+                         Sub(f)
+                             If textos IsNot Nothing Then textos.Add(Texto(f))
+                             Todos(Of Button)(f).First(Function(b) b.Text.Replace("&", "") = boton).PerformClick()
+                         End Sub)
+    End Function
+
+    ''' <summary>The texts a dialog shows: its controls' and those it draws itself (Mono's message box).</summary>
+    Function Texto(ByVal f As Form) As String
+        Dim campos = f.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(c) c.FieldType Is GetType(String))
+        Return String.Join(" ", Todos(Of Control)(f).Select(Function(c) c.Text).Concat(campos.Select(Function(c) CStr(c.GetValue(f)))))
+    End Function
+
+    Function Todos(Of T As Control)(ByVal padre As Control) As List(Of T)
+        Dim lista As New List(Of T)
+        For Each c As Control In padre.Controls
+            If TypeOf c Is T Then lista.Add(CType(c, T))
+            lista.AddRange(Todos(Of T)(c))
+        Next
+        Return lista
+    End Function
 
     Function Control(Of T As Control)(ByVal padre As Control) As T
-        For Each c As Control In padre.Controls
-            If TypeOf c Is T Then Return CType(c, T)
-            Dim dentro As T = Control(Of T)(c)
-            If dentro IsNot Nothing Then Return dentro
-        Next
-        Return Nothing
+        Return Todos(Of T)(padre).FirstOrDefault()
     End Function
 
 End Module

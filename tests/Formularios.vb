@@ -22,7 +22,7 @@ Public Class Formularios
         Dim fichero As String = ObtenerRutaCarpetaEspecial(mceIDLPaths.CSIDL_SYSTEM) & "\qclinicas.txt"
         Dim antes As Integer = If(File.Exists(fichero), File.ReadAllLines(fichero).Length, 0)
         Dim actual As String = "", disponible As String = ""
-        AlAbrirse(Function(f) TypeOf f Is frmUACActualizador,
+        Using reloj As Timer = AlAbrirse(Function(f) TypeOf f Is frmUACActualizador,
                   Sub(f)
                       Dim uac As frmUACActualizador = CType(f, frmUACActualizador)
                       actual = uac.lblActual.Text
@@ -30,8 +30,9 @@ Public Class Formularios
                       uac.btnCancelar.PerformClick()
                       uac.Close()
                   End Sub)
-        Using uac As New frmUACActualizador()
-            uac.Mostrar("1.0.0.0", "1.2.0.0")
+            Using uac As New frmUACActualizador()
+                uac.Mostrar("1.0.0.0", "1.2.0.0")
+            End Using
         End Using
 
         Assert.Equal("1.0.0.0", actual)
@@ -48,14 +49,14 @@ Public Class Formularios
         Directory.CreateDirectory(recibidos)
         Dim antes As Integer = Directory.GetFiles(recibidos).Length
         Dim texto As String = ""
-        AlAbrirse(Function(f) f.Text = "Error en la aplicación",
+        Using reloj As Timer = AlAbrirse(Function(f) f.Text = "Error en la aplicación",
                   Sub(f)
                       texto = f.Controls.OfType(Of Label)().First().Text
                       Control(Of CheckBox)(f).Checked = True
                       Control(Of Button)(f).PerformClick()
                   End Sub)
-
-        modDebug.InformarError(New InvalidOperationException("fallo de prueba"), True)
+            modDebug.InformarError(New InvalidOperationException("fallo de prueba"), True)
+        End Using
 
         Assert.Contains("fallo de prueba", texto)
         Dim nuevos As String() = Directory.GetFiles(recibidos)

@@ -97,6 +97,8 @@ Public MustInherit Class cConfiguracionBase(Of T As {Class, New})
     ''' <remarks></remarks>
     Private Shared Function ObtenerConexion(ByVal eRutaFichero As String) As SQLiteConnection
         Dim conn As SQLiteConnection = Nothing
+        ' SQLite opens the file itself, so the path takes this system's separator.
+        eRutaFichero = eRutaFichero.Replace("\"c, IO.Path.DirectorySeparatorChar)
 
         ' An explicit connection string takes precedence. If it cannot be opened, an exception is
         ' thrown and the file path is not tried.

@@ -1,0 +1,110 @@
+Imports autoUpdate
+Imports ICSharpCode.SharpZipLib.Zip
+
+''' <summary>AU2-AU4: cActualizador as the main program uses it, from its own folder.</summary>
+Public Class Actualizaciones
+    Implements IDisposable
+
+    Private Const BASE As String = "descargas/actualizaciones/"
+    ''' <summary>The program's folders, as cActualizador works them out in this host.</summary>
+    Private ReadOnly App, AutoUpdate As String
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each carpeta As String In {"Settings", "update"}
+            If Directory.Exists(Path.Combine(App, carpeta)) Then Directory.Delete(Path.Combine(App, carpeta), True)
+        Next
+    End Sub
+
+    Public Sub New()
+        Dim sonda As New cActualizador(Nothing)
+        App = sonda.LaRutaAplicacion
+        AutoUpdate = sonda.LaRutaAutoUpdate
+        Directory.CreateDirectory(Path.Combine(App, "Settings"))
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "datos", "config.sqlite"), Path.Combine(App, "Settings", "config.sqlite"), True)
+        cConfiguracionBase(Of cConfiguracion).Conexion = Nothing
+        Servir("www.google.com", "index.html", "<html>hola</html>")
+        Root().ejecutarCONSULTA("UPDATE Configuraciones SET fechaBBDD = '2026-01-10' WHERE Id = 1")
+        Servir("servidor-actualizaciones.example", BASE & "dir", "2026-01-05" & vbCrLf & "2026-02-01" & vbCrLf & "2026-03-15" & vbCrLf)
+    End Sub
+
+    <Fact>
+    Public Sub BuscaLasFechasNuevasYComparaVersiones()
+        Dim act As New cActualizador(Nothing)
+        Assert.True(act.estaOK)
+        Assert.Equal(#1/10/2026#, act.fechaBBDD)
+        Assert.Equal({#2/1/2026#, #3/15/2026#}, act.lasFechas.ToArray())
+        Assert.True(act.existenActualizaciones(cActualizador.enmTipoActualizacion.enmBBDD))
+
+        Dim v As Integer() = act.versionPrograma.Split("."c).Select(Function(p) CInt(p)).ToArray()
+        Servir("servidor-actualizaciones.example", BASE & "version.txt", act.versionPrograma)
+        Assert.False(act.existenActualizaciones(cActualizador.enmTipoActualizacion.enmPrograma))
+        Servir("servidor-actualizaciones.example", BASE & "version.txt", String.Format("{0}.{1}.{2}.{3}", v(0), v(1), v(2), v(3) + 1))
+        Assert.True(act.existenActualizaciones(cActualizador.enmTipoActualizacion.enmPrograma))
+        Servir("servidor-actualizaciones.example", BASE & "version.txt", String.Format("{0}.{1}.9.9", v(0) - 1, v(1)))
+        Assert.False(act.existenActualizaciones(cActualizador.enmTipoActualizacion.enmPrograma))
+    End Sub
+
+    <Fact>
+    Public Sub SinFechaEnLaBaseDeDatosEmpiezaEn2009()
+        Root().ejecutarCONSULTA("UPDATE Configuraciones SET fechaBBDD = NULL WHERE Id = 1")
+        Dim act As New cActualizador(New Form())
+        Assert.Equal(#1/1/2009#, act.fechaBBDD)
+        Assert.Equal(3, act.lasFechas.Count)
+    End Sub
+
+    <Fact>
+    Public Sub ActualizarBBDDAplicaLasActualizacionesNuevas()
+        Root().ejecutarCONSULTA("DROP TABLE IF EXISTS QFISIO.pruebas_bd")
+        Dim sentencias As New Dictionary(Of String, String) From {
+            {"2026/01/05", "INSERT INTO QFISIO.pruebas_bd VALUES ('antigua');"},
+            {"2026/02/01", "CREATE TABLE QFISIO.pruebas_bd (dato VARCHAR(20));" & vbCrLf & "INSERT INTO QFISIO.no_existe VALUES (1);" & vbCrLf & "INSERT INTO QFISIO.pruebas_bd VALUES ('febrero');"},
+            {"2026/03/15", "INSERT INTO QFISIO.pruebas_bd VALUES ('marzo');"}}
+        For Each s As KeyValuePair(Of String, String) In sentencias
+            Dim sql As String = Path.Combine(Nueva(), "update_BD.sql")
+            File.WriteAllText(sql, s.Value)
+            Directory.CreateDirectory(Path.Combine(Servidor("servidor-actualizaciones.example"), BASE & s.Key))
+            Using zip As ZipFile = ZipFile.Create(Path.Combine(Servidor("servidor-actualizaciones.example"), BASE & s.Key, "update.zip"))
+                zip.BeginUpdate()
+                zip.Add(sql, "update_BD.sql")
+                zip.CommitUpdate()
+            End Using
+        Next
+
+        Assert.True(New cActualizador(Nothing).actualizarBBDD())
+
+        Dim datos As New List(Of String)
+        Using r As IDataReader = Root().obtenerReader("SELECT dato FROM QFISIO.pruebas_bd ORDER BY dato")
+            While r.Read()
+                datos.Add(r.GetString(0))
+            End While
+        End Using
+        Assert.Equal({"febrero", "marzo"}, datos.ToArray())
+        Assert.Equal("2026-03-15", Root().obtenerValor_1_a("SELECT DATE_FORMAT(fechaBBDD, '%Y-%m-%d') AS f FROM QFISIO.Configuraciones WHERE Id = 1", "f"))
+    End Sub
+
+    <Fact>
+    Public Sub ActualizarProgramaDescargaLaVersionNueva()
+        Dim act As New cActualizador(Nothing)
+        Dim v As Integer() = act.versionPrograma.Split("."c).Select(Function(p) CInt(p)).ToArray()
+        Servir("servidor-actualizaciones.example", BASE & "version.txt", String.Format("{0}.{1}.{2}.{3}", v(0), v(1) + 1, 0, 0))
+        Servir("servidor-actualizaciones.example", BASE & "autoupdate/lista.txt", "leeme.txt" & vbCrLf)
+        Servir("servidor-actualizaciones.example", BASE & "autoupdate/leeme.txt", "actualizador nuevo")
+        Servir("servidor-actualizaciones.example", BASE & "update/update.zip", "zip del programa")
+
+        Assert.True(act.PuedeActualizar())
+        Assert.Equal("Qclinicas", File.ReadAllText(Path.Combine(App, "update", "qc.upd")).Trim())
+
+        Dim mensajes As New List(Of String)
+        Using reloj As Timer = Responder("Actualizador", "OK", mensajes)
+            Assert.True(act.actualizarPrograma(True))
+        End Using
+
+        If AutoUpdate <> Application.StartupPath Then
+            Assert.Equal("actualizador nuevo", File.ReadAllText(Path.Combine(AutoUpdate, "leeme.txt")))
+        End If
+        Assert.Equal("zip del programa", File.ReadAllText(Path.Combine(App, "update", "OK", "update.zip")))
+        Assert.Equal(2, mensajes.Count)
+        Assert.Contains("no es posible localizar el programa de actualizaciones", mensajes(1))
+    End Sub
+
+End Class

@@ -16,13 +16,13 @@ Public Class Actualizaciones
     End Sub
 
     Public Sub New()
+        Servir("www.google.com", "index.html", "<html>hola</html>")
         Dim sonda As New cActualizador(Nothing)
         App = sonda.LaRutaAplicacion
         AutoUpdate = sonda.LaRutaAutoUpdate
         Directory.CreateDirectory(Path.Combine(App, "Settings"))
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "datos", "config.sqlite"), Path.Combine(App, "Settings", "config.sqlite"), True)
         cConfiguracionBase(Of cConfiguracion).Conexion = Nothing
-        Servir("www.google.com", "index.html", "<html>hola</html>")
         Root().ejecutarCONSULTA("UPDATE Configuraciones SET fechaBBDD = '2026-01-10' WHERE Id = 1")
         Servir("servidor-actualizaciones.example", BASE & "dir", "2026-01-05" & vbCrLf & "2026-02-01" & vbCrLf & "2026-03-15" & vbCrLf)
     End Sub

@@ -49,8 +49,9 @@ Public Class Actualizador
     <Fact>
     Public Sub LasDependenciasInstalanElMotorDeAccess()
         Registry.LocalMachine.DeleteSubKeyTree(CLAVE_ACCESS, False)
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Instalador.exe"),
-                  Path.Combine(Servidor("descargas.example"), "descargas", "componentes", "AceRedist_32.msi"), True)
+        Dim componentes As String = Path.Combine(Servidor("descargas.example"), "descargas", "componentes")
+        Directory.CreateDirectory(componentes)
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Instalador.exe"), Path.Combine(componentes, "AceRedist_32.msi"), True)
         modInstalacionGeneral._RUTA_COMPONENTES = Nueva()
 
         Assert.False(ACCESS.modAccess.EstaInstalado())

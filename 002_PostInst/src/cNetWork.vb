@@ -106,7 +106,7 @@ Public Class cNetWork
             .Clave = Sistema.Configuracion.modSistema._BASE_DATOS_USER_PASS
             .TimeOut = CStr(30)
         End With
-        Dim BBDD As New Sytaza.ADO.MySQL.cComandoSQL_MySQL(strConfiguracionMySQL)
+        Dim BBDD As New autoUpdate.Sytaza.ADO.MySQL.cComandoSQL_MySQL(strConfiguracionMySQL)
         cnx = BBDD.Conectar(strConfiguracionMySQL)
 
         If Not cnx Is Nothing Then

@@ -23,7 +23,7 @@ Public Class ctrWizard_5_Descarga
         CtrComponentes1.Visible = False
     End Sub
 
-    Public Sub DarFoco()
+    Public Sub DarFoco() Implements IControlWizard.DarFoco
 
     End Sub
 
@@ -54,7 +54,7 @@ Public Class ctrWizard_5_Descarga
     Public Sub ActivarCampos(ByVal eEstado As Boolean) Implements IControlWizard.ActivarCampos
     End Sub
 
-    Public Sub LimpiarCampos()
+    Public Sub LimpiarCampos() Implements IControlWizard.LimpiarCampos
         CtrComponentes1.Visible = False
         CtrComponentes1.ConfigurarPosiciones()
         CtrComponentes1.lbl1.Visible = CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.VC)
@@ -360,7 +360,7 @@ Public Class ctrWizard_5_Descarga
         lblInfo.Text = "Descargando " & FICHERO_DESCARGA & "..."
         lblInfo.Refresh()
 
-        With New Sytaza.Redes.Internet.HTTP.DescargaFicheroHTTP(Sytaza.Redes.Internet.HTTP.DescargaFicheroHTTP.MetodosDescarga.VBNet, pb2)
+        With New autoUpdate.Sytaza.Redes.Internet.HTTP.DescargaFicheroHTTP(autoUpdate.Sytaza.Redes.Internet.HTTP.DescargaFicheroHTTP.MetodosDescarga.VBNet, pb2)
             .IniciarDescarga(URI_DESCARGA, RUTA_DESCARGA)
             While .Descargando
                 Application.DoEvents()
@@ -386,7 +386,7 @@ Public Class ctrWizard_5_Descarga
     Private Function comprobarCRC(ByVal eURI As String, ByVal eFichero As String) As Boolean
         Dim Ruta As String = Ficheros.obtenerFicheroTemporal
 
-        With New Sytaza.Redes.Internet.HTTP.DescargaFicheroHTTP(Sytaza.Redes.Internet.HTTP.DescargaFicheroHTTP.MetodosDescarga.VBNet, pb2)
+        With New autoUpdate.Sytaza.Redes.Internet.HTTP.DescargaFicheroHTTP(autoUpdate.Sytaza.Redes.Internet.HTTP.DescargaFicheroHTTP.MetodosDescarga.VBNet, pb2)
             .IniciarDescarga(eURI, Ruta)
             While .Descargando
                 Application.DoEvents()
@@ -406,7 +406,7 @@ Public Class ctrWizard_5_Descarga
 
         lblInfo.Text = "Realizando comprobaciones..."
         lblInfo.Refresh()
-        If Sytaza.Seguridad.Criptografia.modSytazaSeguridadCriptografia.CalcularMD5Fichero(eFichero) = MD5_CALCULADO Then
+        If autoUpdate.Sytaza.Seguridad.Criptografia.modSytazaSeguridadCriptografia.CalcularMD5Fichero(eFichero) = MD5_CALCULADO Then
             Return True
         Else
             Return False

@@ -51,7 +51,7 @@ Public Class ctrWizard_6_Instalacion
 
     End Sub
 
-    Public Sub DarFoco()
+    Public Sub DarFoco() Implements IControlWizard.DarFoco
     End Sub
 
     ''' <summary>
@@ -88,7 +88,7 @@ Public Class ctrWizard_6_Instalacion
         Return (numeroComponentes > 0)
     End Function
 
-    Public Sub ActivarCampos(ByVal eEstado As Boolean)
+    Public Sub ActivarCampos(ByVal eEstado As Boolean) Implements IControlWizard.ActivarCampos
     End Sub
 
     ''' <summary>
@@ -96,7 +96,7 @@ Public Class ctrWizard_6_Instalacion
     ''' Components removed after a successful install no longer show a label, so a retry displays
     ''' only the pending ones.
     ''' </summary>
-    Public Sub LimpiarCampos()
+    Public Sub LimpiarCampos() Implements IControlWizard.LimpiarCampos
         Me.CtrComponentes1.Visible = False
         Me.CtrComponentes1.ConfigurarPosiciones()
         Me.CtrComponentes1.lbl1.Visible = (CType(Me.ParentForm, frmPostInst).listaComponentesInstalar.Contains(ctrComponentes.enmComponente.VC))
@@ -160,7 +160,7 @@ Public Class ctrWizard_6_Instalacion
 
             fijarMaximoBarra(Me.pb2, 100)
             Dim eResultado As ResultadoShell
-            If (Sytaza.ProcesadoaresYSO.SO.esWin64()) Then
+            If (autoUpdate.Sytaza.ProcesadoaresYSO.SO.esWin64()) Then
                 Me.actualizarBarra(Me.pb2, 20, Me.lblInfo, "Instalando Visual C++ Redistributable Packages 2005 32 bits...")
                 eResultado = ShellandWait(Instalacion.VC.modVD._INSTALL_32_2005, Instalacion.VC.modVD._INSTALL_ARG_2005, Instalacion.modInstalacionGeneral._RUTA_COMPONENTES, False, True, Me.pb2)
                 If (eResultado.EjecutadoCorrectamente) Then
@@ -174,7 +174,7 @@ Public Class ctrWizard_6_Instalacion
 
             ' If the 2005 packages failed, the 2010 packages are never attempted.
             If (eResultado.EjecutadoCorrectamente) Then
-                If (Sytaza.ProcesadoaresYSO.SO.esWin64()) Then
+                If (autoUpdate.Sytaza.ProcesadoaresYSO.SO.esWin64()) Then
 
                     Me.actualizarBarra(Me.pb2, 60, Me.lblInfo, "Instalando Visual C++ Redistributable Packages 2010 32 bits...")
                     eResultado = ShellandWait(Instalacion.VC.modVD._INSTALL_32_2010, Instalacion.VC.modVD._INSTALL_ARG_2010, Instalacion.modInstalacionGeneral._RUTA_COMPONENTES, False, True, Me.pb2)
@@ -204,7 +204,7 @@ Public Class ctrWizard_6_Instalacion
             fijarMaximoBarra(Me.pb2, 100)
             Dim eResultado As ResultadoShell
             Me.actualizarBarra(Me.pb2, 50, Me.lblInfo, "Instalando Windows imaging components...")
-            If (Sytaza.ProcesadoaresYSO.SO.esWin64()) Then
+            If (autoUpdate.Sytaza.ProcesadoaresYSO.SO.esWin64()) Then
                 eResultado = ShellandWait(Instalacion.WIC.modWIC._INSTALL_64, Instalacion.WIC.modWIC._INSTALL_ARG, Instalacion.modInstalacionGeneral._RUTA_COMPONENTES, False, True, Me.pb2)
                 If (Not eResultado.EjecutadoCorrectamente) Then
                     Return False
@@ -250,7 +250,7 @@ Public Class ctrWizard_6_Instalacion
             Me.actualizarBarra(Me.pb2, 25, Me.lblInfo, "Instalando SAP Crystal Reports...")
 
             Dim eResultado As ResultadoShell
-            If (Sytaza.ProcesadoaresYSO.SO.esWin64() = True) Then
+            If (autoUpdate.Sytaza.ProcesadoaresYSO.SO.esWin64() = True) Then
 
                 eResultado = ShellandWait(Instalacion.CRYSTAL_REPORTS.modCrystal._INSTALL_64, Instalacion.CRYSTAL_REPORTS.modCrystal._INSTALL_ARG, Instalacion.modInstalacionGeneral._RUTA_COMPONENTES, False, True, Me.pb2)
                 If (eResultado.EjecutadoCorrectamente) Then
@@ -331,7 +331,7 @@ Public Class ctrWizard_6_Instalacion
             fijarMaximoBarra(Me.pb2, 100)
             Me.actualizarBarra(Me.pb2, 60, Me.lblInfo, "Copiando archivos a destino...")
             Try
-                Sytaza.Ficheros.modSytazaFicheros.copiarArchivos(New DirectoryInfo(Instalacion.MYSQL.modMySQL._RUTA_MYSQL_UNZIP), New DirectoryInfo(Instalacion.MYSQL.modMySQL._DIRECTORIO_MYSQL), True)
+                autoUpdate.Sytaza.Ficheros.modSytazaFicheros.copiarArchivos(New DirectoryInfo(Instalacion.MYSQL.modMySQL._RUTA_MYSQL_UNZIP), New DirectoryInfo(Instalacion.MYSQL.modMySQL._DIRECTORIO_MYSQL), True)
             Catch ex As Exception
                 Return False
             End Try
@@ -599,7 +599,7 @@ Public Class ctrWizard_6_Instalacion
             fijarMaximoBarra(Me.pb2, 100)
             Me.actualizarBarra(Me.pb2, 70, Me.lblInfo, "Copiando archivos a destino...")
             Try
-                Sytaza.Ficheros.modSytazaFicheros.copiarArchivos(New DirectoryInfo(Instalacion.PROGRAMA.modPrograma._RUTA_PROGRAMA_UNZIP), New DirectoryInfo(Instalacion.modInstalacionGeneral._RUTA_INSTALACION), True)
+                autoUpdate.Sytaza.Ficheros.modSytazaFicheros.copiarArchivos(New DirectoryInfo(Instalacion.PROGRAMA.modPrograma._RUTA_PROGRAMA_UNZIP), New DirectoryInfo(Instalacion.modInstalacionGeneral._RUTA_INSTALACION), True)
             Catch ex As Exception
                 Return False
             End Try
@@ -813,7 +813,7 @@ Public Class ctrWizard_6_Instalacion
 
             ' No failures also ends the loop; only a Yes answer after failures runs another pass.
             If (Me.CtrComponentes1.ContarMarcados(False) > 0) Then
-                rInstalacion = Sytaza.KryptonForms.modSytazaKryptonForms.MostrarMensaje("Algunos de los componentes no se han podido instalar, ¿quiere volver a intentarlo?", "Error en componentes", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
+                rInstalacion = autoUpdate.Sytaza.KryptonForms.modSytazaKryptonForms.MostrarMensaje("Algunos de los componentes no se han podido instalar, ¿quiere volver a intentarlo?", "Error en componentes", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
                 If (rInstalacion = MsgBoxResult.No) Then
                     eResultadoInstalacion = False
                 End If

@@ -233,7 +233,7 @@ Public Class frmPostInst
             ' The step's help HTML from the resources is written to a new temporary file each
             ' time, and the browser is pointed at that file. If the file is missing, the help
             ' panel is hidden.
-            NomFichero = Sytaza.Ficheros.modSytazaFicheros.obtenerFicheroTemporal()
+            NomFichero = autoUpdate.Sytaza.Ficheros.modSytazaFicheros.obtenerFicheroTemporal()
             Salida = New System.IO.StreamWriter(NomFichero)
             Salida.Write(Cls)
             Salida.Close()
@@ -385,7 +385,7 @@ Public Class frmPostInst
                     ' The -t 00 argument asks for a restart with no delay.
                     Process.Start("shutdown", "-r -t 00")                       'Reiniciamos el equipo, cerramos todo lo abierto previamente
                     Instalacion.modInstalacionGeneral.ExitWindows(2, -1)        'Salimos del sistema
-                    Sytaza.Sistema.Procesos.cProceso.matarProceso(Sytaza.Sistema.Procesos.cProceso.buscarProcesoPorNombre("QclinicasInstalador.exe"))
+                    autoUpdate.Sytaza.Sistema.Procesos.cProceso.matarProceso(autoUpdate.Sytaza.Sistema.Procesos.cProceso.buscarProcesoPorNombre("QclinicasInstalador.exe"))
                 End If
                 End
             End If

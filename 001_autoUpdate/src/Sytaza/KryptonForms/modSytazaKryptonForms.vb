@@ -8,5 +8,13 @@ Public Module modSytazaKryptonForms
         Return CType(MessageBox.Show(elTexto, elTitulo, losBotones, elIcono, elBotonDefecto), MsgBoxResult)
     End Function
 
+    ''' <summary>
+    ''' Vacía el control; con el botón de una caja (ButtonSpecAny), la caja que lo lleva.
+    ''' </summary>
+    Public Sub LimpiarControl(ByVal sender As Object)
+        If TypeOf sender Is ComponentFactory.Krypton.Toolkit.ButtonSpecAny Then sender = sender.Owner
+        CType(sender, Control).Text = String.Empty
+    End Sub
+
 End Module
 End Namespace

@@ -106,12 +106,12 @@ Public Class KryptonLabel
     Public ReadOnly Property StateCommon As PaletteState
 
     Public Sub New()
-        AutoSize = True
         Values = New Values(Me)
         StateCommon = New PaletteState(Sub(f)
                                            _fuente = f
                                            AplicarFuente()
                                        End Sub)
+        AutoSize = True
     End Sub
 
     Public Overrides Function GetPreferredSize(ByVal proposedSize As Size) As Size

@@ -38,6 +38,7 @@ Public Class Asistente
             CType(f.pControl.Controls(0), ctrWizard_3_Tipo).radREDCliente.Checked = True
             Assert.Equal(TipoInstalacion.Servidor, f.tipoInstalacion)
             f.btnSiguiente.PerformClick()
+            CType(f.pControl.Controls(0), ctrWizard_4_Componentes).tInicio.Stop()
             Assert.Equal(TipoInstalacion.Cliente, f.tipoInstalacion)
         End Using
     End Sub

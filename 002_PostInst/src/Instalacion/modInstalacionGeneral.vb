@@ -32,7 +32,7 @@ Module modInstalacionGeneral
 
         _RUTA_EJECUTABLE = _RUTA_INSTALACION + "\Qclinicas.exe"
         _RUTA_COMPONENTES = _RUTA_INSTALACION + "\componentes"
-        _RUTA_SQLITE = _RUTA_INSTALACION + "\Settings\config.sqlite"
+        autoUpdate.Sistema.BaseDatos.modBaseDatos._RUTA_SQLITE = _RUTA_INSTALACION + "\Settings\config.sqlite"
 
         CrearDirectorioDestino()
     End Sub

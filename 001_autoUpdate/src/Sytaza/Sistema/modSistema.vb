@@ -179,7 +179,7 @@ Namespace Sytaza.Sistema
 
             Finally
                 My.Computer.FileSystem.CurrentDirectory = CurrentWorkingDirectory
-                rsTmp = New ResultadoShell(eProc)
+                rsTmp = New ResultadoShell(If(resultado, eProc, Nothing))
                 ' Set after construction because the constructor leaves HoraInicio at its default.
                 ' If the failure comes before Start, ihora keeps its default value, Date.MinValue.
                 rsTmp.HoraInicio = ihora

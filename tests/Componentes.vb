@@ -1,0 +1,88 @@
+Imports PostInst
+Imports PostInst.Instalacion
+Imports Microsoft.Win32
+
+''' <summary>PI3-PI5: steps 4 to 6 detect, download and install the components (scripts/componentes serves them).</summary>
+Public Class Componentes
+
+    Private ReadOnly App As String = Nueva()
+
+    ''' <summary>
+    ''' Opens the wizard on its own folder, nothing installed, and runs it from step 4 for the given
+    ''' type, answering No to the retry question, until hasta holds or four minutes pass.
+    ''' </summary>
+    Private Function Asistente(ByVal tipo As TipoInstalacion, ByVal hasta As Func(Of frmPostInst, Boolean)) As frmPostInst
+        Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE", False)
+        Dim f As New frmPostInst()
+        f.Show()
+        modInstalacionGeneral._RUTA_INSTALACION = App
+        modInstalacionGeneral._RUTA_COMPONENTES = App & "\componentes"
+        Directory.CreateDirectory(Path.Combine(App, "componentes"))
+        Directory.CreateDirectory(Path.Combine(App, "Settings"))
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "datos", "config.sqlite"), Path.Combine(App, "Settings", "config.sqlite"))
+        Global.autoUpdate.Sistema.BaseDatos.modBaseDatos._RUTA_SQLITE = App & "\Settings\config.sqlite"
+        Global.autoUpdate.cConfiguracionBase(Of Global.autoUpdate.cConfiguracion).Conexion = Nothing
+        modInstalacionGeneral._NECESITA_REINICIAR = False
+
+        GetType(frmPostInst).GetField("Paso", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, 3)
+        f.tipoInstalacion = tipo
+        Using reloj As Timer = Responder("Error en componentes", "No")
+            f.btnSiguiente.PerformClick()
+            Dim limite As Date = Now.AddSeconds(240)
+            While Not hasta(f) AndAlso Now < limite
+                Application.DoEvents()
+                Threading.Thread.Sleep(10)
+            End While
+        End Using
+        Return f
+    End Function
+
+    ''' <summary>A client install: steps 4 to 7 run by themselves up to step 8.</summary>
+    <Fact>
+    Public Sub UnaInstalacionClienteLlegaSolaAlPaso8()
+        Using f As frmPostInst = Asistente(TipoInstalacion.Cliente, Function(a) TypeOf a.pControl.Controls(0) Is ctrWizard_8_Finalizacion)
+            Assert.IsType(Of ctrWizard_8_Finalizacion)(f.pControl.Controls(0))
+            Assert.Empty(f.listaComponentesInstalar)
+        End Using
+        Assert.True(VC.modVD.EstaInstaldo() OrElse Global.autoUpdate.Sytaza.ProcesadoaresYSO.SO.esWin64())
+        Assert.True(NET_FRAMEWORK_4.moNET4.EstaInstalado())
+        Assert.True(CRYSTAL_REPORTS.modCrystal.EstaInstalado())
+        Assert.True(ACCESS.modAccess.EstaInstalado())
+        Assert.True(modInstalacionGeneral._NECESITA_REINICIAR)
+        Assert.True(File.Exists(Path.Combine(App, "Qclinicas.exe")))
+        Assert.Contains("regsvr32 Codejock.Calendar.v15.2.1.ocx /s", File.ReadAllText(Environment.GetEnvironmentVariable("REGISTRO_STUBS")))
+    End Sub
+
+    ''' <summary>A server install: MySQL and the database stop at their .bat scripts, which Mono refuses.</summary>
+    <Fact>
+    Public Sub EnElServidorMySQLYLaBaseDeDatosQuedanPendientes()
+        Using f As frmPostInst = Asistente(TipoInstalacion.Servidor, Function(a) TypeOf a.pControl.Controls(0) Is ctrWizard_6_Instalacion AndAlso CType(a.pControl.Controls(0), ctrWizard_6_Instalacion).btnRepetir.Visible)
+            Assert.IsType(Of ctrWizard_6_Instalacion)(f.pControl.Controls(0))
+            Assert.Equal({ctrComponentes.enmComponente.MySQL, ctrComponentes.enmComponente.BaseDatos}, f.listaComponentesInstalar.ToArray())
+            Assert.Equal("&Salir", f.btnSiguiente.Text)
+        End Using
+        Assert.Contains("port=3336", File.ReadAllText(PostInst.Instalacion.MYSQL.modMySQL._FICHERO_MY_INI.Replace("\"c, "/"c)))
+        Assert.StartsWith("DROP DATABASE IF EXISTS QFISIO;", File.ReadAllText(BBDD.modBBD._RUTA_SCRIPT_SQL.Replace("\"c, "/"c)))
+    End Sub
+
+    ''' <summary>A file already downloaded with a good MD5 stays; one whose .crc does not match gets its cross.</summary>
+    <Fact>
+    Public Sub UnCRCQueNoCoincideDejaElComponentePendiente()
+        Dim servidor As String = Path.Combine(Comun.Servidor("componentes.example"), "descargas", "componentes")
+        File.WriteAllText(Path.Combine(servidor, "AceRedist_32.msi.crc"), "00000000000000000000000000000000")
+        Dim previo As String = Path.Combine(App, "componentes", "dotNetFx40_Full_x86_x64.exe")
+        Directory.CreateDirectory(Path.GetDirectoryName(previo))
+        File.Copy(Path.Combine(servidor, "dotNetFx40_Full_x86_x64.exe"), previo)
+        File.SetLastWriteTime(previo, #1/1/2020#)
+        Try
+            Using f As frmPostInst = Asistente(TipoInstalacion.Cliente, Function(a) TypeOf a.pControl.Controls(0) Is ctrWizard_5_Descarga AndAlso CType(a.pControl.Controls(0), ctrWizard_5_Descarga).btnRepetir.Visible)
+                Assert.IsType(Of ctrWizard_5_Descarga)(f.pControl.Controls(0))
+                Assert.Equal("&Salir", f.btnSiguiente.Text)
+            End Using
+            Assert.Equal(#1/1/2020#, File.GetLastWriteTime(previo))
+        Finally
+            File.Delete(Path.Combine(servidor, "AceRedist_32.msi.crc"))
+        End Try
+    End Sub
+
+End Class

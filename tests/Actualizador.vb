@@ -11,11 +11,7 @@ Public Class Actualizador
     <Fact>
     Public Sub ElProgramaAplicaLaActualizacionPreparada()
         Dim app As String = Nueva()
-        Dim programa As String = Path.Combine(app, "AutoUpdate")
-        Directory.CreateDirectory(programa)
-        For Each fichero As String In Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory)
-            File.Copy(fichero, Path.Combine(programa, Path.GetFileName(fichero)))
-        Next
+        Dim programa As String = Instalar(Path.Combine(app, "AutoUpdate"))
         Registry.LocalMachine.CreateSubKey(CLAVE_ACCESS & "\InstallRoot").Close()
         Root().ejecutarCONSULTA("UPDATE Usuarios SET seActualizo = 0")
 

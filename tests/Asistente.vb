@@ -47,11 +47,7 @@ Public Class Asistente
     <Fact>
     Public Sub FinalizarPideElReinicio()
         Dim app As String = Nueva()
-        Dim programa As String = Path.Combine(app, "PostInst")
-        Directory.CreateDirectory(programa)
-        For Each fichero As String In Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory)
-            File.Copy(fichero, Path.Combine(programa, Path.GetFileName(fichero)))
-        Next
+        Dim programa As String = Instalar(Path.Combine(app, "PostInst"))
         File.WriteAllText(Path.Combine(app, "Qclinicas.exe"), "")
         Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\RunOnce").Close()
         Dim registro As String = Environment.GetEnvironmentVariable("REGISTRO_STUBS")
@@ -61,6 +57,10 @@ Public Class Asistente
             Assert.True(p.WaitForExit(60000))
         End Using
 
+        Dim limite As Date = Now.AddSeconds(20)
+        While Not File.ReadAllText(registro).Contains("shutdown") AndAlso Now < limite
+            Threading.Thread.Sleep(100)
+        End While
         Dim pedido As String = File.ReadAllText(registro)
         Assert.Contains("shutdown -r -t 00", pedido)
         Assert.Contains("ExitWindowsEx 2 -1", pedido)

@@ -5,7 +5,8 @@ Imports Microsoft.Win32
 ''' <summary>PI3-PI5: steps 4 to 6 detect, download and install the components (scripts/componentes serves them).</summary>
 Public Class Componentes
 
-    Private ReadOnly App As String = Nueva()
+    ''' <summary>One folder for all: the installation modules keep the paths of their first use.</summary>
+    Private Shared ReadOnly App As String = Nueva()
 
     ''' <summary>
     ''' Opens the wizard on its own folder, nothing installed, and runs it from step 4 for the given
@@ -19,7 +20,7 @@ Public Class Componentes
         modInstalacionGeneral._RUTA_COMPONENTES = App & "\componentes"
         Directory.CreateDirectory(Path.Combine(App, "componentes"))
         Directory.CreateDirectory(Path.Combine(App, "Settings"))
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "datos", "config.sqlite"), Path.Combine(App, "Settings", "config.sqlite"))
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "datos", "config.sqlite"), Path.Combine(App, "Settings", "config.sqlite"), True)
         Global.autoUpdate.Sistema.BaseDatos.modBaseDatos._RUTA_SQLITE = App & "\Settings\config.sqlite"
         Global.autoUpdate.cConfiguracionBase(Of Global.autoUpdate.cConfiguracion).Conexion = Nothing
         modInstalacionGeneral._NECESITA_REINICIAR = False
@@ -72,7 +73,7 @@ Public Class Componentes
         File.WriteAllText(Path.Combine(servidor, "AceRedist_32.msi.crc"), "00000000000000000000000000000000")
         Dim previo As String = Path.Combine(App, "componentes", "dotNetFx40_Full_x86_x64.exe")
         Directory.CreateDirectory(Path.GetDirectoryName(previo))
-        File.Copy(Path.Combine(servidor, "dotNetFx40_Full_x86_x64.exe"), previo)
+        File.Copy(Path.Combine(servidor, "dotNetFx40_Full_x86_x64.exe"), previo, True)
         File.SetLastWriteTime(previo, #1/1/2020#)
         Try
             Using f As frmPostInst = Asistente(TipoInstalacion.Cliente, Function(a) TypeOf a.pControl.Controls(0) Is ctrWizard_5_Descarga AndAlso CType(a.pControl.Controls(0), ctrWizard_5_Descarga).btnRepetir.Visible)

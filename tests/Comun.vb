@@ -11,6 +11,15 @@ Friend Module Comun
         Return ruta
     End Function
 
+    ''' <summary>Copies the programs as built (this folder) into carpeta, as an install lays them out.</summary>
+    Function Instalar(ByVal carpeta As String) As String
+        Directory.CreateDirectory(carpeta)
+        For Each fichero As String In Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory)
+            File.Copy(fichero, Path.Combine(carpeta, Path.GetFileName(fichero)))
+        Next
+        Return carpeta
+    End Function
+
     ''' <summary>The stand-in server's folder of a host (scripts/entorno sets CARPETA_SERVIDOR).</summary>
     Function Servidor(ByVal elHost As String) As String
         Dim ruta As String = Path.Combine(Environment.GetEnvironmentVariable("CARPETA_SERVIDOR"), elHost)

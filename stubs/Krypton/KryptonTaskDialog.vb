@@ -3,7 +3,6 @@
 
 <Flags>
 Public Enum TaskDialogButtons
-    None = 0
     OK = 1
 End Enum
 

@@ -7,7 +7,7 @@ Public Class Actualizaciones
 
     Private Const BASE As String = "descargas/actualizaciones/"
     ''' <summary>The program's folders, as cActualizador works them out in this host.</summary>
-    Private ReadOnly App, AutoUpdate As String
+    Private ReadOnly App As String
 
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each carpeta As String In {"Settings", "update"}
@@ -19,7 +19,6 @@ Public Class Actualizaciones
         Servir("www.google.com", "index.html", "<html>hola</html>")
         Dim sonda As New cActualizador(Nothing)
         App = sonda.LaRutaAplicacion
-        AutoUpdate = sonda.LaRutaAutoUpdate
         Directory.CreateDirectory(Path.Combine(App, "Settings"))
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "datos", "config.sqlite"), Path.Combine(App, "Settings", "config.sqlite"), True)
         cConfiguracionBase(Of cConfiguracion).Conexion = Nothing
@@ -82,29 +81,43 @@ Public Class Actualizaciones
         Assert.Equal("2026-03-15", Root().obtenerValor_1_a("SELECT DATE_FORMAT(fechaBBDD, '%Y-%m-%d') AS f FROM QFISIO.Configuraciones WHERE Id = 1", "f"))
     End Sub
 
+    ''' <summary>The main program (tests/Principal) in its folder with AutoUpdate/ and Settings/ hands the new version to the updater, which applies it.</summary>
     <Fact>
-    Public Sub ActualizarProgramaDescargaLaVersionNueva()
-        Dim act As New cActualizador(Nothing)
-        Dim v As Integer() = act.versionPrograma.Split("."c).Select(Function(p) CInt(p)).ToArray()
-        Servir("servidor-actualizaciones.example", BASE & "version.txt", String.Format("{0}.{1}.{2}.{3}", v(0), v(1) + 1, 0, 0))
+    Public Sub ActualizarProgramaPasaLaVersionNuevaAlActualizador()
+        Dim app As String = Instalar(Nueva())
+        Instalar(Path.Combine(app, "AutoUpdate"))
+        Directory.CreateDirectory(Path.Combine(app, "Settings"))
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "datos", "config.sqlite"), Path.Combine(app, "Settings", "config.sqlite"))
+        Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Office\14.0\Access Connectivity Engine\InstallRoot").Close()
+        Root().ejecutarCONSULTA("UPDATE Usuarios SET seActualizo = 0")
+
+        Dim v As Version = GetType(cActualizador).Assembly.GetName().Version
+        Servir("servidor-actualizaciones.example", BASE & "version.txt", String.Format("{0}.{1}.0.0", v.Major, v.Minor + 1))
         Servir("servidor-actualizaciones.example", BASE & "autoupdate/lista.txt", "leeme.txt" & vbCrLf)
         Servir("servidor-actualizaciones.example", BASE & "autoupdate/leeme.txt", "actualizador nuevo")
-        Servir("servidor-actualizaciones.example", BASE & "update/update.zip", "zip del programa")
-
-        Assert.True(act.PuedeActualizar())
-        Assert.Equal("Qclinicas", File.ReadAllText(Path.Combine(App, "update", "qc.upd")).Trim())
-
-        Dim mensajes As New List(Of String)
-        Using reloj As Timer = Responder("Actualizador", "OK", mensajes)
-            Assert.True(act.actualizarPrograma(True))
+        Dim marca As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Marca.exe")
+        Servir("servidor-actualizaciones.example", BASE & "update/update.zip", "")
+        Using zip As ZipFile = ZipFile.Create(Path.Combine(Servidor("servidor-actualizaciones.example"), BASE & "update/update.zip"))
+            zip.BeginUpdate()
+            zip.Add(marca, "sub/nuevo.exe")
+            zip.Add(marca, "postUpdate.exe")
+            zip.Add(marca, "Qclinicas.exe")
+            zip.CommitUpdate()
         End Using
 
-        If AutoUpdate <> Application.StartupPath Then
-            Assert.Equal("actualizador nuevo", File.ReadAllText(Path.Combine(AutoUpdate, "leeme.txt")))
-        End If
-        Assert.Equal("zip del programa", File.ReadAllText(Path.Combine(App, "update", "OK", "update.zip")))
-        Assert.Equal(2, mensajes.Count)
-        Assert.Contains("no es posible localizar el programa de actualizaciones", mensajes(1))
+        Using p As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(app, "Principal.exe") & """") With {.UseShellExecute = False})
+            Assert.True(p.WaitForExit(90000))
+        End Using
+        Dim limite As Date = Now.AddSeconds(90)
+        While Not File.Exists(Path.Combine(app, "Qclinicas.exe.marca")) AndAlso Now < limite
+            Threading.Thread.Sleep(200)
+        End While
+
+        Assert.Equal("actualizador nuevo", File.ReadAllText(Path.Combine(app, "AutoUpdate", "leeme.txt")))
+        Assert.True(File.Exists(Path.Combine(app, "sub", "nuevo.exe")))
+        Assert.True(File.Exists(Path.Combine(app, "postUpdate.exe.marca")))
+        Assert.True(File.Exists(Path.Combine(app, "Qclinicas.exe.marca")))
+        Assert.Equal(1L, Root().obtenerValor_1_1("SELECT MIN(seActualizo) FROM Usuarios"))
     End Sub
 
 End Class

@@ -15,7 +15,7 @@ Public Class Actualizador
         Registry.LocalMachine.CreateSubKey(CLAVE_ACCESS & "\InstallRoot").Close()
         Root().ejecutarCONSULTA("UPDATE Usuarios SET seActualizo = 0")
 
-        Dim ok As String = Path.Combine(app, "Update", "OK")
+        Dim ok As String = Path.Combine(app, "update", "OK")
         Directory.CreateDirectory(ok)
         Dim marca As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Marca.exe")
         Using zip As ZipFile = ZipFile.Create(Path.Combine(ok, "update.zip"))

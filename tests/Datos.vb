@@ -78,6 +78,11 @@ Public Class Datos
             Assert.Equal("Ana", r.GetString(0))
         End Using
         Assert.Equal("", cmd.obtenerValor_1_a("SELECT nombre FROM pruebas_ado WHERE Id = 99", "nombre"))
+        ' Update tells whether rows changed, whatever the key's type.
+        Assert.True(cmd.Update(New ArrayList From {"nota", "importe"}, New ArrayList From {"x", "0"}, "pruebas_ado", "nombre", "Ana"))
+        Assert.True(cmd.Update(New ArrayList From {"nota"}, New ArrayList From {"y"}, "pruebas_ado", "importe", "0"))
+        Assert.Equal("y", cmd.obtenerValor_1_a("SELECT nota FROM pruebas_ado WHERE Id = 1", "nota"))
+        Assert.False(cmd.Update(New ArrayList From {"nota"}, New ArrayList From {"z"}, "pruebas_ado", "nombre", "nadie"))
         Assert.Equal("Id 1", ComandoSQL.QuitarComillas("'Id' ""1"""))
     End Sub
 

@@ -51,4 +51,16 @@ Public Class Ficheros
         Assert.True(Not File.Exists(destino) OrElse New FileInfo(destino).Length = 0)
     End Sub
 
+    <Fact>
+    Public Sub LaDescargaSincronaTerminaAlVolver()
+        Servir("descargas.example", "docs/sincrona.txt", "hola")
+        Dim destino As String = Path.Combine(Nueva(), "si.txt")
+        Dim descarga As New DescargaFicheroHTTP(DescargaFicheroHTTP.MetodosDescarga.Sync)
+        descarga.IniciarDescarga("http://descargas.example/docs/sincrona.txt", destino)
+        Assert.False(descarga.Descargando)
+        Assert.Equal("hola", File.ReadAllText(destino))
+        Assert.ThrowsAny(Of Exception)(Sub() descarga.IniciarDescarga("http://descargas.example/no/existe.txt", destino))
+        Assert.False(descarga.Descargando)
+    End Sub
+
 End Class

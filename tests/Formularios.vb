@@ -7,9 +7,11 @@ Public Class Formularios
     ''' <summary>AU6: mostrar() shows the window and does not start the update run.</summary>
     <Fact>
     Public Sub MostrarEnseñaLaVentanaSinActualizar()
+        Global.autoUpdate.Instalacion.modInstalacionGeneral._RUTA_COMPONENTES = "antes"
         Using f As New frmAutoUpdate()
             f.mostrar()
             Application.DoEvents()
+            Assert.Equal("antes", Global.autoUpdate.Instalacion.modInstalacionGeneral._RUTA_COMPONENTES)
             Assert.True(f.Visible)
             Assert.False(f.tInicio.Enabled)
             Assert.Equal("Realizando operaciones previas...", f.lblInformacion.Text)

@@ -660,7 +660,7 @@ Public Class cActualizador
 
                     Dim _laEjecucionActualizador As String = iLaRutaAutoUpdate & "\autoUpdate.exe"
                     If File.Exists(_laEjecucionActualizador) Then
-                        Process.Start(_laEjecucionActualizador)
+                        Process.Start(_laEjecucionActualizador.Replace("\"c, IO.Path.DirectorySeparatorChar))
                         Threading.Thread.Sleep(1000)
                         End
                     Else
@@ -870,14 +870,14 @@ Public Class cActualizador
         escribirLog("CA07 - Comprobando estructura de directorios / Creando directorios...")
         If Not laVentana Is Nothing Then laVentana.mostrarMensaje("Realizando comprobaciones...", 56)
         Try
-            If Not Directory.Exists(rutaApp & "\Update") Then Directory.CreateDirectory(rutaApp & "\Update")
+            If Not Directory.Exists(rutaApp & "\update") Then Directory.CreateDirectory(rutaApp & "\update")
         Catch ex As Exception
             escribirLog("CA07.E - Error creando directorios...")
             escribirLog(ex.Message)
             escribirLog(ex.StackTrace)
         End Try
         Try
-            If Not Directory.Exists(rutaApp & "\Update\OK") Then Directory.CreateDirectory(rutaApp & "\Update\OK")
+            If Not Directory.Exists(rutaApp & "\update\OK") Then Directory.CreateDirectory(rutaApp & "\update\OK")
         Catch ex As Exception
             escribirLog("CA07.E - Error creando directorios...")
             escribirLog(ex.Message)
@@ -885,7 +885,7 @@ Public Class cActualizador
         End Try
 
         If Not laVentana Is Nothing Then laVentana.mostrarMensaje("Descomprimiendo nuevos ficheros...", 60)
-        Dim rutaDirectorio As String = rutaApp & "\Update\OK"
+        Dim rutaDirectorio As String = rutaApp & "\update\OK"
         Dim rutaZip As String = rutaDirectorio & "\update.zip"
         escribirLog("CA08 - rutaDirectorio : " & rutaDirectorio)
         escribirLog("CA09 - rutaFicheroUpdate : " & rutaZip)

@@ -65,7 +65,6 @@ Public Class frmAutoUpdate
     Private Sub frmAutoUpdate_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         seActivaDebug()
-        Instalacion.modInstalacionGeneral.CrearVariablesGlobales()
 
         ' IMPORTANTE: Inicializamos la presentación del programa
         SytazaPresentacion.mostrarBordes(Me, Color.FromArgb(83, 83, 83))
@@ -79,6 +78,7 @@ Public Class frmAutoUpdate
         mostrarMensaje("Realizando operaciones previas...", Me.barraCarga.Minimum)
 
         If (Me.soloPresentacion = False) Then
+            Instalacion.modInstalacionGeneral.CrearVariablesGlobales()
             Me.tInicio.Start()
         End If
 

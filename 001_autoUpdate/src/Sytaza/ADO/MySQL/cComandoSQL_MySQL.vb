@@ -232,7 +232,7 @@ Public Class cComandoSQL_MySQL
         retorno = sqlCommand.ExecuteNonQuery()
         conn.Close()
         sqlCommand.Dispose()
-        Return If(retorno > 0 AndAlso eValorCampo, True, False)
+        Return If(retorno > 0, True, False)
 
     End Function
 

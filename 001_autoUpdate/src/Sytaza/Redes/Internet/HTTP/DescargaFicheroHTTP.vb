@@ -46,8 +46,10 @@ Public Class DescargaFicheroHTTP
                 ClienteWeb.DownloadFileAsync(New Uri(urlRemota), archivoLocal)
             ElseIf MetodoDescarga = MetodosDescarga.Sync Then
                 ClienteWeb.DownloadFile(New Uri(urlRemota), archivoLocal)
+                Descargando = False
             End If
         Catch ex As Exception
+            Descargando = False
             Throw New Exception("Error al descargar el archivo " + urlRemota + " a " + archivoLocal, ex)
         End Try
     End Sub

@@ -44,7 +44,7 @@ Public Class Actualizador
     ''' <summary>The Access engine missing: downloaded, checked against its .crc, installed.</summary>
     <Fact>
     Public Sub LasDependenciasInstalanElMotorDeAccess()
-        Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE", False)
+        SinComponentes()
         Dim componentes As String = Path.Combine(Servidor("descargas.example"), "descargas", "componentes")
         Directory.CreateDirectory(componentes)
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Instalador.exe"), Path.Combine(componentes, "AceRedist_32.msi"), True)

@@ -49,7 +49,6 @@ Public Class Asistente
         Dim app As String = Nueva()
         Dim programa As String = Instalar(Path.Combine(app, "PostInst"))
         File.WriteAllText(Path.Combine(app, "Qclinicas.exe"), "")
-        Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\RunOnce").Close()
         Dim registro As String = Environment.GetEnvironmentVariable("REGISTRO_STUBS")
         File.WriteAllText(registro, "")
 

@@ -99,7 +99,7 @@ Public Class Biblioteca
 
     <Fact>
     Public Sub DeteccionDeNetYDeLosComponentes()
-        Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE", False)
+        SinComponentes()
         Assert.False(cNetFramework.NFCheck(cNetFramework.Version.NF4))
         Assert.False(NET_FRAMEWORK_4.moNET4.EstaInstalado())
         Assert.False(CRYSTAL_REPORTS.modCrystal.EstaInstalado())

@@ -1,19 +1,19 @@
 Imports PostInst
 Imports PostInst.Instalacion
-Imports Microsoft.Win32
 
-''' <summary>PI3-PI5: steps 4 to 6 detect, download and install the components (scripts/componentes serves them).</summary>
+''' <summary>PI3-PI7: steps 4 to 7 detect, download and install the components (scripts/componentes serves them) and save the database settings.</summary>
 Public Class Componentes
 
     ''' <summary>One folder for all: the installation modules keep the paths of their first use.</summary>
     Private Shared ReadOnly App As String = Nueva()
 
     ''' <summary>
-    ''' Opens the wizard on its own folder, nothing installed, and runs it from step 4 for the given
-    ''' type, answering No to the retry question, until hasta holds or four minutes pass.
+    ''' Opens the wizard on its own folder, nothing installed, takes it as its user does through its
+    ''' first three steps with the given type, and lets it run by itself from step 4, answering No to
+    ''' the retry question, until hasta holds or four minutes pass.
     ''' </summary>
     Private Function Asistente(ByVal tipo As TipoInstalacion, ByVal hasta As Func(Of frmPostInst, Boolean)) As frmPostInst
-        Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE", False)
+        SinComponentes()
         Dim f As New frmPostInst()
         f.Show()
         modInstalacionGeneral._RUTA_INSTALACION = App
@@ -25,8 +25,10 @@ Public Class Componentes
         Global.autoUpdate.cConfiguracionBase(Of Global.autoUpdate.cConfiguracion).Conexion = Nothing
         modInstalacionGeneral._NECESITA_REINICIAR = False
 
-        GetType(frmPostInst).GetField("Paso", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, 3)
-        f.tipoInstalacion = tipo
+        f.btnSiguiente.PerformClick()
+        CType(f.pControl.Controls(0), ctrWizard_2_Licencia).chkAceptarLicencia.Checked = True
+        f.btnSiguiente.PerformClick()
+        CType(f.pControl.Controls(0), ctrWizard_3_Tipo).radREDCliente.Checked = (tipo = TipoInstalacion.Cliente)
         Using reloj As Timer = Responder("Error en componentes", "No")
             f.btnSiguiente.PerformClick()
             Dim limite As Date = Now.AddSeconds(240)
@@ -38,10 +40,14 @@ Public Class Componentes
         Return f
     End Function
 
-    ''' <summary>A client install: steps 4 to 7 run by themselves up to step 8.</summary>
+    Private Function EnElPaso8(ByVal f As frmPostInst) As Boolean
+        Return TypeOf f.pControl.Controls(0) Is ctrWizard_8_Finalizacion
+    End Function
+
+    ''' <summary>A client install: steps 4 to 7 run by themselves up to step 8, without MySQL and the database, and find the server on the network.</summary>
     <Fact>
     Public Sub UnaInstalacionClienteLlegaSolaAlPaso8()
-        Using f As frmPostInst = Asistente(TipoInstalacion.Cliente, Function(a) TypeOf a.pControl.Controls(0) Is ctrWizard_8_Finalizacion)
+        Using f As frmPostInst = Asistente(TipoInstalacion.Cliente, AddressOf EnElPaso8)
             Assert.IsType(Of ctrWizard_8_Finalizacion)(f.pControl.Controls(0))
             Assert.Empty(f.listaComponentesInstalar)
         End Using
@@ -52,18 +58,27 @@ Public Class Componentes
         Assert.True(modInstalacionGeneral._NECESITA_REINICIAR)
         Assert.True(File.Exists(Path.Combine(App, "Qclinicas.exe")))
         Assert.Contains("regsvr32 Codejock.Calendar.v15.2.1.ocx /s", File.ReadAllText(Environment.GetEnvironmentVariable("REGISTRO_STUBS")))
+        Assert.False(File.Exists(Path.Combine(App, "componentes", "mysql.zip")))
+        Assert.False(File.Exists(Path.Combine(App, "componentes", "bbdd.zip")))
+        ' The search pings the namespace's network (scripts/entorno), where MariaDB answers at 10.77.0.1.
+        Assert.Equal("10.77.0.1|3336|QFISIO|usuario|" & PostInst.Sistema.Configuracion.modSistema._BASE_DATOS_USER_PASS, Guardada())
     End Sub
 
-    ''' <summary>A server install: MySQL and the database stop at their .bat scripts, which Mono refuses.</summary>
+    ''' <summary>A server install: MySQL's scripts and the database's gen.bat run (stand-ins cmd, net, mysql.exe), QFISIO is created anew and step 7 saves this server.</summary>
     <Fact>
-    Public Sub EnElServidorMySQLYLaBaseDeDatosQuedanPendientes()
-        Using f As frmPostInst = Asistente(TipoInstalacion.Servidor, Function(a) TypeOf a.pControl.Controls(0) Is ctrWizard_6_Instalacion AndAlso CType(a.pControl.Controls(0), ctrWizard_6_Instalacion).btnRepetir.Visible)
-            Assert.IsType(Of ctrWizard_6_Instalacion)(f.pControl.Controls(0))
-            Assert.Equal({ctrComponentes.enmComponente.MySQL, ctrComponentes.enmComponente.BaseDatos}, f.listaComponentesInstalar.ToArray())
-            Assert.Equal("&Salir", f.btnSiguiente.Text)
+    Public Sub UnaInstalacionServidorCreaLaBaseDeDatosYLaGuarda()
+        Root().ejecutarCONSULTA("CREATE TABLE IF NOT EXISTS QFISIO.anterior (a INT)")
+        Using f As frmPostInst = Asistente(TipoInstalacion.Servidor, AddressOf EnElPaso8)
+            Assert.IsType(Of ctrWizard_8_Finalizacion)(f.pControl.Controls(0))
+            Assert.Empty(f.listaComponentesInstalar)
         End Using
         Assert.Contains("port=3336", File.ReadAllText(PostInst.Instalacion.MYSQL.modMySQL._FICHERO_MY_INI.Replace("\"c, "/"c)))
-        Assert.StartsWith("DROP DATABASE IF EXISTS QFISIO;", File.ReadAllText(BBDD.modBBD._RUTA_SCRIPT_SQL.Replace("\"c, "/"c)))
+        Dim registro As String = File.ReadAllText(Environment.GetEnvironmentVariable("REGISTRO_STUBS"))
+        Assert.Contains("net stop mysqlqc", registro)
+        Assert.Contains("net start mysqlqc", registro)
+        Assert.Equal(0L, Root().obtenerValor_1_1("SELECT COUNT(*) FROM information_schema.TABLES WHERE TABLE_SCHEMA = 'QFISIO' AND TABLE_NAME = 'anterior'"))
+        Assert.Equal(1L, Root().obtenerValor_1_1("SELECT COUNT(*) FROM QFISIO.Configuraciones"))
+        Assert.Equal("127.0.0.1|3336|QFISIO|usuario|" & PostInst.Sistema.Configuracion.modSistema._BASE_DATOS_USER_PASS, Guardada())
     End Sub
 
     ''' <summary>A file already downloaded with a good MD5 stays; one whose .crc does not match gets its cross.</summary>

@@ -1,4 +1,5 @@
 Imports autoUpdate.Sytaza.ADO.MySQL
+Imports Microsoft.Win32
 
 ' The tests share the registry, the database, the stand-in server and the modules' state.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
@@ -20,6 +21,16 @@ Friend Module Comun
         Return carpeta
     End Function
 
+    ''' <summary>Nothing installed: deletes the keys under SOFTWARE but Microsoft\Windows, which Windows has (scripts/entorno).</summary>
+    Sub SinComponentes(Optional ByVal clave As String = "SOFTWARE")
+        Using k As RegistryKey = Registry.LocalMachine.OpenSubKey(clave, True)
+            For Each nombre As String In If(k Is Nothing, New String() {}, k.GetSubKeyNames())
+                Dim ruta As String = (clave & "\" & nombre).ToLower()
+                If ruta = "software\microsoft" Then SinComponentes(ruta) Else If ruta <> "software\microsoft\windows" Then k.DeleteSubKeyTree(nombre)
+            Next
+        End Using
+    End Sub
+
     ''' <summary>The stand-in server's folder of a host (scripts/entorno sets CARPETA_SERVIDOR).</summary>
     Function Servidor(ByVal elHost As String) As String
         Dim ruta As String = Path.Combine(Environment.GetEnvironmentVariable("CARPETA_SERVIDOR"), elHost)
@@ -37,6 +48,13 @@ Friend Module Comun
     Function Root() As cComandoSQL_MySQL
         Return New cComandoSQL_MySQL(New autoUpdate.Sytaza.ADO.strConfiguracionBBDD With {.BBDD = "QFISIO", .Servidor = "127.0.0.1", .Puerto = "3336",
             .Usuario = "root", .Clave = autoUpdate.Sistema.BaseDatos.modSistema_BaseDatos._BASE_DATOS_ROOT_PASS, .TimeOut = "30"})
+    End Function
+
+    ''' <summary>The settings saved in step 7: server, port, database, user and password.</summary>
+    Function Guardada() As String
+        Dim conf As Global.autoUpdate.cConfiguracion = Global.autoUpdate.cConfiguracionBase(Of Global.autoUpdate.cConfiguracion).Instancia
+        conf.Cargar(1)
+        Return String.Join("|", conf.BBDDServidor, conf.BBDDPuerto, conf.BBDDNombre, conf.BBDDUsuario, conf.BBDDPassword)
     End Function
 
     ''' <summary>

@@ -135,7 +135,7 @@ Public Class ctrWizard_4_Componentes
                 CType(Me.ParentForm, frmPostInst).listaComponentesInstalar.Add(PostInst.ctrComponentes.enmComponente.MySQL)
             End If
         Else
-            CtrComponentes1.MarcarEtiqueta(PostInst.ctrComponentes.enmComponente.MySQL, PostInst.ctrComponentes.enmEstado.Nada, False, True, False)
+            CtrComponentes1.MarcarEtiqueta(PostInst.ctrComponentes.enmComponente.MySQL, PostInst.ctrComponentes.enmEstado.Nada, False, True, True)
         End If
 
 
@@ -147,7 +147,7 @@ Public Class ctrWizard_4_Componentes
             CtrComponentes1.MarcarEtiqueta(PostInst.ctrComponentes.enmComponente.BaseDatos, PostInst.ctrComponentes.enmEstado.X, False, False, False)
             CType(Me.ParentForm, frmPostInst).listaComponentesInstalar.Add(PostInst.ctrComponentes.enmComponente.BaseDatos)
         Else
-            CtrComponentes1.MarcarEtiqueta(PostInst.ctrComponentes.enmComponente.BaseDatos, PostInst.ctrComponentes.enmEstado.Nada, False, True, False)
+            CtrComponentes1.MarcarEtiqueta(PostInst.ctrComponentes.enmComponente.BaseDatos, PostInst.ctrComponentes.enmEstado.Nada, False, True, True)
         End If
 
         CtrComponentes1.MarcarEtiqueta(PostInst.ctrComponentes.enmComponente.Programa, PostInst.ctrComponentes.enmEstado.Flecha, True, False, False)

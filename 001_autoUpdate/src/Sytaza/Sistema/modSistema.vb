@@ -146,8 +146,10 @@ Namespace Sytaza.Sistema
 
 
                 eProc = New Process
-                eProc.StartInfo.FileName = eEjecutable
+                ' A batch file goes to the command interpreter, as Windows' shell hands it.
+                eProc.StartInfo.FileName = If(eEjecutable.ToLower.EndsWith(".bat"), "cmd", eEjecutable)
                 If eArgumentos <> "" Then eProc.StartInfo.Arguments = eArgumentos
+                If eEjecutable.ToLower.EndsWith(".bat") Then eProc.StartInfo.Arguments = "/c """ & eEjecutable & """ " & eArgumentos
 
                 If eOculto Then
                     eProc.StartInfo.WindowStyle = ProcessWindowStyle.Hidden

@@ -95,15 +95,7 @@ Public Class Actualizaciones
         Servir("servidor-actualizaciones.example", BASE & "version.txt", String.Format("{0}.{1}.0.0", v.Major, v.Minor + 1))
         Servir("servidor-actualizaciones.example", BASE & "autoupdate/lista.txt", "leeme.txt" & vbCrLf)
         Servir("servidor-actualizaciones.example", BASE & "autoupdate/leeme.txt", "actualizador nuevo")
-        Dim marca As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Marca.exe")
-        Servir("servidor-actualizaciones.example", BASE & "update/update.zip", "")
-        Using zip As ZipFile = ZipFile.Create(Path.Combine(Servidor("servidor-actualizaciones.example"), BASE & "update/update.zip"))
-            zip.BeginUpdate()
-            zip.Add(marca, "sub/nuevo.exe")
-            zip.Add(marca, "postUpdate.exe")
-            zip.Add(marca, "Qclinicas.exe")
-            zip.CommitUpdate()
-        End Using
+        CrearActualizacion(Path.Combine(Servidor("servidor-actualizaciones.example"), BASE & "update/update.zip"))
 
         Using p As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(app, "Principal.exe") & """") With {.UseShellExecute = False})
             Assert.True(p.WaitForExit(90000))
@@ -114,7 +106,7 @@ Public Class Actualizaciones
         End While
 
         Assert.Equal("actualizador nuevo", File.ReadAllText(Path.Combine(app, "AutoUpdate", "leeme.txt")))
-        Assert.True(File.Exists(Path.Combine(app, "sub", "nuevo.exe")))
+        Assert.True(File.Exists(Path.Combine(app, "sub", "a.txt")))
         Assert.True(File.Exists(Path.Combine(app, "postUpdate.exe.marca")))
         Assert.True(File.Exists(Path.Combine(app, "Qclinicas.exe.marca")))
         Assert.Equal(1L, Root().obtenerValor_1_1("SELECT MIN(seActualizo) FROM Usuarios"))

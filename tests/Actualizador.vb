@@ -1,6 +1,5 @@
 Imports autoUpdate
 Imports autoUpdate.Instalacion
-Imports ICSharpCode.SharpZipLib.Zip
 Imports Microsoft.Win32
 
 Public Class Actualizador
@@ -16,16 +15,7 @@ Public Class Actualizador
         Root().ejecutarCONSULTA("UPDATE Usuarios SET seActualizo = 0")
 
         Dim ok As String = Path.Combine(app, "update", "OK")
-        Directory.CreateDirectory(ok)
-        Dim marca As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Marca.exe")
-        Using zip As ZipFile = ZipFile.Create(Path.Combine(ok, "update.zip"))
-            zip.BeginUpdate()
-            zip.Add(Path.Combine(programa, "autoUpdate.exe.config"), "sub/a.txt")
-            zip.Add(Path.Combine(programa, "autoUpdate.exe.config"), "sub/b.txt")
-            zip.Add(marca, "postUpdate.exe")
-            zip.Add(marca, "Qclinicas.exe")
-            zip.CommitUpdate()
-        End Using
+        CrearActualizacion(Path.Combine(ok, "update.zip"))
 
         Using p As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(programa, "autoUpdate.exe") & """") With {.UseShellExecute = False})
             Assert.True(p.WaitForExit(90000))

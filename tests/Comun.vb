@@ -21,6 +21,20 @@ Friend Module Comun
         Return carpeta
     End Function
 
+    ''' <summary>An update.zip: two files in a sub-folder, postUpdate.exe and Qclinicas.exe (Marca.exe, which marks its runs).</summary>
+    Sub CrearActualizacion(ByVal ruta As String)
+        Dim marca As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Marca.exe")
+        Directory.CreateDirectory(Path.GetDirectoryName(ruta))
+        Using zip As ICSharpCode.SharpZipLib.Zip.ZipFile = ICSharpCode.SharpZipLib.Zip.ZipFile.Create(ruta)
+            zip.BeginUpdate()
+            zip.Add(marca, "sub/a.txt")
+            zip.Add(marca, "sub/b.txt")
+            zip.Add(marca, "postUpdate.exe")
+            zip.Add(marca, "Qclinicas.exe")
+            zip.CommitUpdate()
+        End Using
+    End Sub
+
     ''' <summary>Nothing installed: deletes the keys under SOFTWARE but Microsoft\Windows, which Windows has (scripts/entorno).</summary>
     Sub SinComponentes(Optional ByVal clave As String = "SOFTWARE")
         Using k As RegistryKey = Registry.LocalMachine.OpenSubKey(clave, True)

@@ -58,17 +58,24 @@ Public Class Actualizaciones
             {"2026/01/05", "INSERT INTO QFISIO.pruebas_bd VALUES ('antigua');"},
             {"2026/02/01", "CREATE TABLE QFISIO.pruebas_bd (dato VARCHAR(20));" & vbCrLf & "INSERT INTO QFISIO.no_existe VALUES (1);" & vbCrLf & "INSERT INTO QFISIO.pruebas_bd VALUES ('febrero');"},
             {"2026/03/15", "INSERT INTO QFISIO.pruebas_bd VALUES ('marzo');"}}
-        For Each s As KeyValuePair(Of String, String) In sentencias
-            Dim sql As String = Path.Combine(Nueva(), "update_BD.sql")
-            File.WriteAllText(sql, s.Value)
-            Directory.CreateDirectory(Path.Combine(Servidor("servidor-actualizaciones.example"), BASE & s.Key))
-            Using zip As ZipFile = ZipFile.Create(Path.Combine(Servidor("servidor-actualizaciones.example"), BASE & s.Key, "update.zip"))
-                zip.BeginUpdate()
-                zip.Add(sql, "update_BD.sql")
-                zip.CommitUpdate()
-            End Using
-        Next
+        Dim publicar = Sub(fecha As String)
+                           Dim sql As String = Path.Combine(Nueva(), "update_BD.sql")
+                           File.WriteAllText(sql, sentencias(fecha))
+                           Directory.CreateDirectory(Path.Combine(Servidor("servidor-actualizaciones.example"), BASE & fecha))
+                           Using zip As ZipFile = ZipFile.Create(Path.Combine(Servidor("servidor-actualizaciones.example"), BASE & fecha, "update.zip"))
+                               zip.BeginUpdate()
+                               zip.Add(sql, "update_BD.sql")
+                               zip.CommitUpdate()
+                           End Using
+                       End Sub
+        publicar("2026/01/05")
+        publicar("2026/02/01")
+        File.Delete(Path.Combine(Servidor("servidor-actualizaciones.example"), BASE & "2026/03/15/update.zip"))
 
+        ' March's update cannot be downloaded: the date stays at February's, so the next run fetches March again.
+        Assert.True(New cActualizador(Nothing).actualizarBBDD())
+        Assert.Equal("2026-02-01", Root().obtenerValor_1_a("SELECT DATE_FORMAT(fechaBBDD, '%Y-%m-%d') AS f FROM QFISIO.Configuraciones WHERE Id = 1", "f"))
+        publicar("2026/03/15")
         Assert.True(New cActualizador(Nothing).actualizarBBDD())
 
         Dim datos As New List(Of String)
@@ -79,6 +86,14 @@ Public Class Actualizaciones
         End Using
         Assert.Equal({"febrero", "marzo"}, datos.ToArray())
         Assert.Equal("2026-03-15", Root().obtenerValor_1_a("SELECT DATE_FORMAT(fechaBBDD, '%Y-%m-%d') AS f FROM QFISIO.Configuraciones WHERE Id = 1", "f"))
+    End Sub
+
+    ''' <summary>Without a version on the server there is nothing to update, and nothing goes wrong.</summary>
+    <Fact>
+    Public Sub ActualizarProgramaSinVersionEnElServidorNoHaceNada()
+        File.Delete(Path.Combine(Servidor("servidor-actualizaciones.example"), BASE & "version.txt"))
+        Assert.True(New cActualizador(Nothing).actualizarPrograma(False))
+        Assert.Empty(Directory.GetFiles(Path.Combine(App, "update", "OK")))
     End Sub
 
     ''' <summary>The main program (tests/Principal) in its folder with AutoUpdate/ and Settings/ hands the new version to the updater, which applies it.</summary>
@@ -93,7 +108,7 @@ Public Class Actualizaciones
 
         Dim v As Version = GetType(cActualizador).Assembly.GetName().Version
         Servir("servidor-actualizaciones.example", BASE & "version.txt", String.Format("{0}.{1}.0.0", v.Major, v.Minor + 1))
-        Servir("servidor-actualizaciones.example", BASE & "autoupdate/lista.txt", "leeme.txt" & vbCrLf)
+        Servir("servidor-actualizaciones.example", BASE & "autoupdate/lista.txt", "leeme.txt" & vbCrLf & "..\fuera.txt" & vbCrLf)
         Servir("servidor-actualizaciones.example", BASE & "autoupdate/leeme.txt", "actualizador nuevo")
         CrearActualizacion(Path.Combine(Servidor("servidor-actualizaciones.example"), BASE & "update/update.zip"))
 
@@ -106,6 +121,7 @@ Public Class Actualizaciones
         End While
 
         Assert.Equal("actualizador nuevo", File.ReadAllText(Path.Combine(app, "AutoUpdate", "leeme.txt")))
+        Assert.False(File.Exists(Path.Combine(app, "fuera.txt")))
         Assert.True(File.Exists(Path.Combine(app, "sub", "a.txt")))
         Assert.True(File.Exists(Path.Combine(app, "postUpdate.exe.marca")))
         Assert.True(File.Exists(Path.Combine(app, "Qclinicas.exe.marca")))

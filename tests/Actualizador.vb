@@ -16,11 +16,16 @@ Public Class Actualizador
 
         Dim ok As String = Path.Combine(app, "update", "OK")
         CrearActualizacion(Path.Combine(ok, "update.zip"))
+        Root().ejecutarCONSULTA("DROP TABLE IF EXISTS QFISIO.pruebas_script")
+        Directory.CreateDirectory(Path.Combine(app, "MYSQL", "bin"))
+        File.WriteAllText(Path.Combine(app, "bbdd.sql"), "CREATE TABLE pruebas_script (a INT);")
 
-        Using p As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(programa, "autoUpdate.exe") & """") With {.UseShellExecute = False})
-            Assert.True(p.WaitForExit(90000))
-        End Using
-        Threading.Thread.Sleep(2000)
+        Ejecutar(programa)
+
+        ' bbdd.sql went to mysql through ejecuta.bat, whose line carries no password.
+        Assert.Equal(1L, Root().obtenerValor_1_1("SELECT COUNT(*) FROM information_schema.TABLES WHERE TABLE_SCHEMA = 'QFISIO' AND TABLE_NAME = 'pruebas_script'"))
+        Assert.False(File.Exists(Path.Combine(app, "bbdd.sql")))
+        Assert.False(File.Exists(Path.Combine(app, "MYSQL", "bin", "bbdd.sql")))
 
         Assert.True(File.Exists(Path.Combine(app, "sub", "a.txt")))
         Assert.True(File.Exists(Path.Combine(app, "sub", "b.txt")))
@@ -29,6 +34,27 @@ Public Class Actualizador
         Assert.False(File.Exists(Path.Combine(ok, "update.zip")))
         Assert.True(File.Exists(Path.Combine(app, "Qclinicas.exe.marca")))
         Assert.Equal(1L, Root().obtenerValor_1_1("SELECT MIN(seActualizo) FROM Usuarios"))
+    End Sub
+
+    ''' <summary>A database script that fails is kept where the next run looks for it.</summary>
+    <Fact>
+    Public Sub UnScriptQueFallaSeQuedaParaLaSiguienteVez()
+        Dim app As String = Nueva()
+        Dim programa As String = Instalar(Path.Combine(app, "AutoUpdate"))
+        Registry.LocalMachine.CreateSubKey(CLAVE_ACCESS & "\InstallRoot").Close()
+        Directory.CreateDirectory(Path.Combine(app, "MYSQL", "bin"))
+        File.WriteAllText(Path.Combine(app, "bbdd.sql"), "INSERT INTO no_existe VALUES (1);")
+
+        Ejecutar(programa)
+
+        Assert.Equal("INSERT INTO no_existe VALUES (1);", File.ReadAllText(Path.Combine(app, "bbdd.sql")))
+    End Sub
+
+    Private Sub Ejecutar(ByVal programa As String)
+        Using p As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(programa, "autoUpdate.exe") & """") With {.UseShellExecute = False})
+            Assert.True(p.WaitForExit(90000))
+        End Using
+        Threading.Thread.Sleep(2000)
     End Sub
 
     ''' <summary>The Access engine missing: downloaded, checked against its .crc, installed.</summary>

@@ -31,6 +31,26 @@ Public Class BaseDatos
         Assert.False(PostInst.Instalacion.modInstalacionGeneral.GuardarConfiguracion(New strConfiguracionBBDD With {.Servidor = "x", .Puerto = "1"}))
     End Sub
 
+    ''' <summary>PI7: the search of the network stops when its caller's flag is set during it.</summary>
+    <Fact>
+    Public Sub LaBusquedaSeParaConLaMarcaDeQuienLlama()
+        Dim puerto As String = PostInst.Sistema.Configuracion.modSistema._BASE_DATOS_PUERTO
+        ' No server answers on this port, so only the flag can end the search before its 254 addresses.
+        PostInst.Sistema.Configuracion.modSistema._BASE_DATOS_PUERTO = "1"
+        ListaEquipos = New Dictionary(Of Integer, cEquipo)
+        Dim parar As Boolean = False
+        Using barra As New ProgressBar(), etiqueta As New KryptonLabel(), reloj As New Timer With {.Interval = 500}
+            AddHandler reloj.Tick, Sub() parar = True
+            reloj.Start()
+            Try
+                Assert.True(cNetWork.localizarEquipos(barra, etiqueta, parar))
+            Finally
+                PostInst.Sistema.Configuracion.modSistema._BASE_DATOS_PUERTO = puerto
+            End Try
+            Assert.True(barra.Value < 100)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub EsIPValida()
         Assert.True(cNetWork.esIPValida(" 10.77.0.1 "))

@@ -52,6 +52,13 @@ Public Class Biblioteca
         Assert.Equal("hola", File.ReadAllText(Path.Combine(carpeta, "leeme.txt")))
         Assert.True(modSytazaInternetHTTP.DescargarFichero("http://descargas.example/docs/leeme.txt", carpeta, "otro.txt"))
         Assert.Equal("hola", File.ReadAllText(Path.Combine(carpeta, "otro.txt")))
+
+        ' A newer copy takes the place of the one already there; a missing file is an error.
+        Servir("descargas.example", "docs/leeme.txt", "adiós")
+        Assert.True(modSytazaInternetHTTP.DescargarFichero("http://descargas.example/docs/leeme.txt", carpeta))
+        Assert.Equal("adiós", File.ReadAllText(Path.Combine(carpeta, "leeme.txt")))
+        Assert.ThrowsAny(Of Exception)(Function() modSytazaInternetHTTP.DescargarFichero("http://descargas.example/docs/no-existe.txt", carpeta))
+        Assert.False(File.Exists(Path.Combine(carpeta, "no-existe.txt")))
     End Sub
 
     <Fact>
@@ -74,6 +81,9 @@ Public Class Biblioteca
         cProceso.mataProcesoWhile("dormir_prueba", 3)
         Assert.True(dos.WaitForExit(5000) AndAlso tres.WaitForExit(5000))
         Assert.Equal(-1, cProceso.buscarProcesoPorNombre("dormir_prueba"))
+
+        Dim fallo As Global.autoUpdate.Sytaza.Sistema.ResultadoShell = Global.autoUpdate.Sytaza.Sistema.ShellandWait(Path.Combine(Nueva(), "no-existe.exe"), "", Nueva(), True, False)
+        Assert.False(fallo.EjecutadoCorrectamente)
 
         Assert.Equal("C:\Program Files\App", cProceso.obtenerRutaUninstall("""C:\Program Files\App\unins000.exe"" /SILENT"))
         Assert.Equal("", cProceso.obtenerRutaUninstall("unins000.exe /SILENT"))

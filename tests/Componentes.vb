@@ -40,6 +40,19 @@ Public Class Componentes
         Return f
     End Function
 
+    ''' <summary>Clicks a step's Repetir, answers No again, and tells whether Next was enabled while the retry ran.</summary>
+    Private Function SiguienteActivoAlRepetir(ByVal f As frmPostInst, ByVal repetir As Button) As Boolean
+        Dim activo As Boolean = True
+        Using reloj As Timer = AlAbrirse(Function(d) d.Text = "Error en componentes",
+                                         Sub(d)
+                                             activo = f.btnSiguiente.Enabled
+                                             Todos(Of Button)(d).First(Function(b) b.Text.Replace("&", "") = "No").PerformClick()
+                                         End Sub)
+            repetir.PerformClick()
+        End Using
+        Return activo
+    End Function
+
     Private Function EnElPaso8(ByVal f As frmPostInst) As Boolean
         Return TypeOf f.pControl.Controls(0) Is ctrWizard_8_Finalizacion
     End Function
@@ -81,6 +94,23 @@ Public Class Componentes
         Assert.Equal("127.0.0.1|3336|QFISIO|usuario|" & PostInst.Sistema.Configuracion.modSistema._BASE_DATOS_USER_PASS, Guardada())
     End Sub
 
+    ''' <summary>A program archive that cannot be unpacked fails step 6; its retry keeps Next and Back disabled while it runs.</summary>
+    <Fact>
+    Public Sub RepetirLaInstalacionDejaLaNavegacionParada()
+        Dim programa As String = Path.Combine(Comun.Servidor("componentes.example"), "descargas", "componentes", "qclinicas.zip")
+        Dim original As Byte() = File.ReadAllBytes(programa)
+        File.WriteAllText(programa, "no es un zip")
+        Try
+            Using f As frmPostInst = Asistente(TipoInstalacion.Cliente, Function(a) TypeOf a.pControl.Controls(0) Is ctrWizard_6_Instalacion AndAlso CType(a.pControl.Controls(0), ctrWizard_6_Instalacion).btnRepetir.Visible)
+                Assert.IsType(Of ctrWizard_6_Instalacion)(f.pControl.Controls(0))
+                Assert.False(SiguienteActivoAlRepetir(f, CType(f.pControl.Controls(0), ctrWizard_6_Instalacion).btnRepetir))
+                Assert.Equal({ctrComponentes.enmComponente.Programa}, f.listaComponentesInstalar.ToArray())
+            End Using
+        Finally
+            File.WriteAllBytes(programa, original)
+        End Try
+    End Sub
+
     ''' <summary>A file already downloaded with a good MD5 stays; one whose .crc does not match gets its cross.</summary>
     <Fact>
     Public Sub UnCRCQueNoCoincideDejaElComponentePendiente()
@@ -94,6 +124,7 @@ Public Class Componentes
             Using f As frmPostInst = Asistente(TipoInstalacion.Cliente, Function(a) TypeOf a.pControl.Controls(0) Is ctrWizard_5_Descarga AndAlso CType(a.pControl.Controls(0), ctrWizard_5_Descarga).btnRepetir.Visible)
                 Assert.IsType(Of ctrWizard_5_Descarga)(f.pControl.Controls(0))
                 Assert.Equal("&Salir", f.btnSiguiente.Text)
+                Assert.False(SiguienteActivoAlRepetir(f, CType(f.pControl.Controls(0), ctrWizard_5_Descarga).btnRepetir))
             End Using
             Assert.Equal(#1/1/2020#, File.GetLastWriteTime(previo))
         Finally

@@ -24,14 +24,44 @@ Public Class Datos
         conf.Cargar(1)
         Assert.Equal(3400, conf.BBDDPuerto)
 
+        ' A new row takes the next key, so saving it again updates that row.
         conf.Id = 0
         conf.BBDDServidor = "otro"
         conf.Guardar()
+        Assert.Equal(2, conf.Id)
+        conf.BBDDPuerto = 3500
+        conf.Guardar()
         conf.Cargar("SELECT * FROM tConfiguracion WHERE BBDDServidor = 'otro'")
-        Assert.Equal(3400, conf.BBDDPuerto)
-        conf.Eliminar(New Dictionary(Of String, Object) From {{"Id", 0}})
+        Assert.Equal(3500, conf.BBDDPuerto)
+        conf.Eliminar(New Dictionary(Of String, Object) From {{"Id", 2}})
         conf.Cargar("SELECT * FROM tConfiguracion WHERE BBDDServidor = 'otro'")
         Assert.Equal("127.0.0.1", conf.BBDDServidor)
+    End Sub
+
+    ''' <summary>A connection string to a file without a password: the file is keyed and keeps being read.</summary>
+    <Fact>
+    Public Sub UnaCadenaDeConexionSinClaveSigueSirviendo()
+        Dim fichero As String = Path.Combine(Nueva(), "plano.sqlite")
+        Using c As New Data.SQLite.SQLiteConnection("Data Source=" & fichero)
+            c.Open()
+            Using cmd As New Data.SQLite.SQLiteCommand("CREATE TABLE tConfiguracion (Id INTEGER PRIMARY KEY, EnvioErrores BOOLEAN, BBDDServidor TEXT, BBDDUsuario TEXT, BBDDPassword TEXT, BBDDNombre TEXT, BBDDPuerto INTEGER); INSERT INTO tConfiguracion (Id, BBDDServidor) VALUES (1, 'plano')", c)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        Dim conf As cConfiguracion = cConfiguracionBase(Of cConfiguracion).Instancia
+        Try
+            cConfiguracionBase(Of cConfiguracion).CadenaConexion = "Data Source=" & fichero & ";"
+            cConfiguracionBase(Of cConfiguracion).Conexion = Nothing
+            conf.Cargar(1)
+            Assert.Equal("plano", conf.BBDDServidor)
+            conf.BBDDPuerto = 3401
+            conf.Guardar()
+            conf.Cargar(1)
+            Assert.Equal({"plano", "3401"}, {conf.BBDDServidor, CStr(conf.BBDDPuerto)})
+        Finally
+            cConfiguracionBase(Of cConfiguracion).CadenaConexion = ""
+            cConfiguracionBase(Of cConfiguracion).Conexion = Nothing
+        End Try
     End Sub
 
     Private Shared ReadOnly Conf As New strConfiguracionBBDD With {.BBDD = "QFISIO", .Servidor = "127.0.0.1", .Puerto = "3336", .Usuario = "root",
@@ -53,6 +83,15 @@ Public Class Datos
         Assert.False(cmd.compruebaConexion(mala, "Usuarios"))
         Assert.Equal(-1L, cmd.ejecutarCONSULTA("UPDATE NoExiste SET a = 1"))
         Assert.Contains("usuarios", cmd.obtenerTablas())
+
+        ' Each check and each list of tables gives its connection back.
+        Dim antes As Long = cmd.obtenerValor_1_1("SELECT COUNT(*) FROM information_schema.PROCESSLIST")
+        For i As Integer = 1 To 3
+            cmd.compruebaConexion("Usuarios")
+            cmd.compruebaConexion("NoExiste")
+            cmd.obtenerTablas()
+        Next
+        Assert.Equal(antes, cmd.obtenerValor_1_1("SELECT COUNT(*) FROM information_schema.PROCESSLIST"))
     End Sub
 
     <Fact>
@@ -83,6 +122,9 @@ Public Class Datos
         Assert.True(cmd.Update(New ArrayList From {"nota"}, New ArrayList From {"y"}, "pruebas_ado", "importe", "0"))
         Assert.Equal("y", cmd.obtenerValor_1_a("SELECT nota FROM pruebas_ado WHERE Id = 1", "nota"))
         Assert.False(cmd.Update(New ArrayList From {"nota"}, New ArrayList From {"z"}, "pruebas_ado", "nombre", "nadie"))
+        Dim mala As strConfiguracionBBDD = Conf
+        mala.Clave = "no es la clave"
+        Assert.False(cmd.Update(mala, New ArrayList From {"nota"}, New ArrayList From {"z"}, "pruebas_ado", "nombre", "Ana"))
         Assert.Equal("Id 1", ComandoSQL.QuitarComillas("'Id' ""1"""))
     End Sub
 

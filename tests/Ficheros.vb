@@ -27,6 +27,35 @@ Public Class Ficheros
         Assert.False(File.Exists(zip))
     End Sub
 
+    ''' <summary>PostInst's compressor: names relative to the folder however it is written; an existing archive stays unless it may be replaced.</summary>
+    <Fact>
+    Public Sub ComprimirCarpeta_NombresRelativosYDestinoExistente()
+        Dim base As String = Nueva()
+        Directory.CreateDirectory(Path.Combine(base, "datos", "sub"))
+        File.WriteAllText(Path.Combine(base, "datos", "a.txt"), "uno")
+        File.WriteAllText(Path.Combine(base, "datos", "sub", "b.txt"), "dos")
+        Dim anterior As String = Environment.CurrentDirectory
+        Dim zips As New List(Of String)
+        Try
+            Environment.CurrentDirectory = base
+            For Each carpeta As String In {"datos", Path.Combine(base, "datos") & Path.DirectorySeparatorChar}
+                zips.Add(PostInst.Sytaza.Compresores.SytazaCompresores.ComprimirCarpeta(carpeta, FicheroSalida:=Path.Combine(Nueva(), "c.zip")))
+            Next
+        Finally
+            Environment.CurrentDirectory = anterior
+        End Try
+        For Each zip As String In zips
+            Using z As New ICSharpCode.SharpZipLib.Zip.ZipFile(zip)
+                Assert.Equal({"a.txt", "sub/b.txt"}, z.Cast(Of ICSharpCode.SharpZipLib.Zip.ZipEntry)().Select(Function(e) e.Name).OrderBy(Function(n) n).ToArray())
+            End Using
+        Next
+
+        Assert.ThrowsAny(Of Exception)(Function() PostInst.Sytaza.Compresores.SytazaCompresores.ComprimirFicheros(New List(Of String) From {Path.Combine(base, "datos", "a.txt")}, Path.Combine(base, "datos"), FicheroSalida:=zips(0), SobreescribirDestino:=False))
+        Using z As New ICSharpCode.SharpZipLib.Zip.ZipFile(zips(0))
+            Assert.Equal(2L, z.Count)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub AnhadirCondicion_UsaWhereOElNexo()
         Dim sinWhere As String = "SELECT * FROM t"
@@ -49,6 +78,35 @@ Public Class Ficheros
         End While
         Assert.False(descarga.Descargando)
         Assert.True(Not File.Exists(destino) OrElse New FileInfo(destino).Length = 0)
+    End Sub
+
+    ''' <summary>The Internet check gives up after its timeout on a server that never answers.</summary>
+    <Fact>
+    Public Sub LaComprobacionDeInternetRespetaSuTiempo()
+        Dim mudo As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        mudo.Start()
+        Dim proxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:" & CType(mudo.LocalEndpoint, Net.IPEndPoint).Port)
+        Dim reloj As Stopwatch = Stopwatch.StartNew()
+        Try
+            Assert.False(Global.autoUpdate.Sytaza.Redes.Internet.Utilidades.modSytazaRedesInternetUtilidades.ComprobarInternet(1000))
+        Finally
+            Net.WebRequest.DefaultWebProxy = proxy
+            mudo.Stop()
+        End Try
+        Assert.True(reloj.Elapsed.TotalSeconds < 20)
+    End Sub
+
+    ''' <summary>A class saved to a file reads back while another reader holds the file, as it does a read-only file.</summary>
+    <Fact>
+    Public Sub UnaClaseGuardadaSeLeeSinPermisoDeEscritura()
+        Dim fichero As String = Path.Combine(Nueva(), "error.bin")
+        Using ms As MemoryStream = CType(Global.autoUpdate.Utilidades.Serializacion.modSerializacion.SerializarClase(New InvalidOperationException("guardada")), MemoryStream)
+            File.WriteAllBytes(fichero, ms.ToArray())
+        End Using
+        Using otro As New FileStream(fichero, FileMode.Open, FileAccess.Read, FileShare.Read)
+            Assert.Equal("guardada", CType(Global.autoUpdate.Utilidades.Serializacion.modSerializacion.DesSerializarClase(fichero), Exception).Message)
+        End Using
     End Sub
 
     <Fact>

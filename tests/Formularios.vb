@@ -18,7 +18,7 @@ Public Class Formularios
         End Using
     End Sub
 
-    ''' <summary>AU5: both versions shown; Cancelar appends the time to the system folder's file.</summary>
+    ''' <summary>AU5: both versions shown; Actualizar, run as administrator here, and Cancelar append the time to the system folder's file.</summary>
     <Fact>
     Public Sub CancelarApuntaLaHoraEnLaCarpetaDelSistema()
         Dim fichero As String = ObtenerRutaCarpetaEspecial(mceIDLPaths.CSIDL_SYSTEM) & "\qclinicas.txt"
@@ -29,6 +29,9 @@ Public Class Formularios
                       Dim uac As frmUACActualizador = CType(f, frmUACActualizador)
                       actual = uac.lblActual.Text
                       disponible = uac.lblDisponible.Text
+                      Using r As Timer = Responder("UAC", "OK")
+                          uac.btnActualizar.PerformClick()
+                      End Using
                       uac.btnCancelar.PerformClick()
                       uac.Close()
                   End Sub)
@@ -40,7 +43,7 @@ Public Class Formularios
         Assert.Equal("1.0.0.0", actual)
         Assert.Equal("1.2.0.0", disponible)
         Dim lineas As String() = File.ReadAllLines(fichero)
-        Assert.Equal(antes + 1, lineas.Length)
+        Assert.Equal(antes + 2, lineas.Length)
         Assert.True(IsDate(lineas(lineas.Length - 1)))
     End Sub
 
@@ -65,6 +68,22 @@ Public Class Formularios
         Assert.Equal(antes + 1, nuevos.Length)
         Dim ultimo As String = nuevos.OrderBy(Function(n) File.GetLastWriteTime(n)).Last()
         Assert.Contains("fallo de prueba", Text.Encoding.UTF8.GetString(File.ReadAllBytes(ultimo)))
+
+        ' A handler that cannot be reached leaves the report unsent, and the program goes on.
+        Dim proxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:1")
+        Try
+            Using reloj As Timer = AlAbrirse(Function(f) f.Text = "Error en la aplicación",
+                      Sub(f)
+                          Control(Of CheckBox)(f).Checked = True
+                          Control(Of Button)(f).PerformClick()
+                      End Sub)
+                modDebug.InformarError(New InvalidOperationException("sin servidor"), True)
+            End Using
+        Finally
+            Net.WebRequest.DefaultWebProxy = proxy
+        End Try
+        Assert.Equal(antes + 1, Directory.GetFiles(recibidos).Length)
     End Sub
 
     ''' <summary>AU7: escribirLog writes only when debugging is on.</summary>

@@ -478,7 +478,11 @@ Public Class cActualizador
                         If iMostrarProgreso Then Cursor.Current = System.Windows.Forms.Cursors.Default
                     Catch ex As Exception
                         escribirLog("AB06 - Descomprimiendo fichero " & _rutaUpdateZIP & " en " & _rutaUpdate, ex)
+                        ' The date stays at the last update applied, so this one is fetched again next time.
+                        Exit For
                     End Try
+                Else
+                    Exit For
                 End If
                 _fechaUltimo = _fecha
                 If iMostrarProgreso Then aumentarBarra(1)
@@ -571,10 +575,11 @@ Public Class cActualizador
         ' Comprobamos la version del actualizador y, si hay una actualización, la bajamos...
         Dim laVerPrg As String() = versionRemota.Split(CChar("."))
         Dim _miVersionPrg As String() = iVersionPrograma.Split(CChar("."))
-        If CInt(laVerPrg(0)) > CInt(_miVersionPrg(0)) OrElse
+        ' Without a four-part remote version (its download failed) there is nothing to compare.
+        If laVerPrg.Length = 4 AndAlso (CInt(laVerPrg(0)) > CInt(_miVersionPrg(0)) OrElse
            (CInt(laVerPrg(0)) = CInt(_miVersionPrg(0)) And CInt(laVerPrg(1)) > CInt(_miVersionPrg(1))) OrElse
            (CInt(laVerPrg(0)) = CInt(_miVersionPrg(0)) And CInt(laVerPrg(1)) = CInt(_miVersionPrg(1)) And CInt(laVerPrg(2)) > CInt(_miVersionPrg(2))) OrElse
-           (CInt(laVerPrg(0)) = CInt(_miVersionPrg(0)) And CInt(laVerPrg(1)) = CInt(_miVersionPrg(1)) And CInt(laVerPrg(2)) = CInt(_miVersionPrg(2)) And CInt(laVerPrg(3)) > CInt(_miVersionPrg(3))) Then
+           (CInt(laVerPrg(0)) = CInt(_miVersionPrg(0)) And CInt(laVerPrg(1)) = CInt(_miVersionPrg(1)) And CInt(laVerPrg(2)) = CInt(_miVersionPrg(2)) And CInt(laVerPrg(3)) > CInt(_miVersionPrg(3)))) Then
             ' Hay actualización disponible.
             If (Not Application.ProductName.ToUpper.Trim = "AUTOUPDATE") Then
                 ' Actualizamos el actualizador...
@@ -606,6 +611,8 @@ Public Class cActualizador
                         If laRutaFichero <> "" Then
                             _rutaFicheroRemoto = "http://" & iURLBase & "autoupdate/" & laRutaFichero
                             _rutaFicheroLocal = iLaRutaAutoUpdate & "\" & laRutaFichero
+                            ' A name that leads out of the updater's folder is not downloaded.
+                            If Not Path.GetFullPath(_rutaFicheroLocal.Replace("\"c, Path.DirectorySeparatorChar)).StartsWith(Path.GetFullPath(iLaRutaAutoUpdate.Replace("\"c, Path.DirectorySeparatorChar)) & Path.DirectorySeparatorChar) Then Continue While
                             If File.Exists(_rutaFicheroLocal) Then
                                 Try
                                     File.Delete(_rutaFicheroLocal)
@@ -621,6 +628,7 @@ Public Class cActualizador
                             End Try
                         End If
                     End While
+                    _sr.Close()
                 End If
             End If
 
@@ -900,6 +908,7 @@ Public Class cActualizador
                     Cursor.Current = System.Windows.Forms.Cursors.Default
                 End If
             Catch ex As Exception
+                cntOk = False
                 escribirLog("CA10.E - Error descomprimiendo...")
                 escribirLog(ex.Message)
                 escribirLog(ex.StackTrace)
@@ -918,6 +927,7 @@ Public Class cActualizador
                 Dim destino As DirectoryInfo = New DirectoryInfo(rutaApp)
                 Sytaza.Ficheros.modSytazaFicheros.copiarArchivos(origen, destino, True)
             Catch ex As Exception
+                cntOk = False
                 escribirLog("CA12.E - Error moviendo archivos...")
                 escribirLog(ex.Message)
                 escribirLog(ex.StackTrace)
@@ -948,6 +958,7 @@ Public Class cActualizador
             Try
                 Shell(rutaPostInstall, AppWinStyle.Hide, True)
             Catch ex As Exception
+                cntOk = False
                 escribirLog("CA14.E - Error ejecutando PostInstall...", ex)
             End Try
         End If

@@ -105,7 +105,11 @@ Public MustInherit Class cConfiguracionBase(Of T As {Class, New})
         If Not String.IsNullOrEmpty(_CadenaConexion) Then
             If SePuedeConectar(_CadenaConexion) Then
                 conn = New SQLiteConnection(_CadenaConexion)
-                EncriptarConexion(conn)
+                ' Once the file is keyed with CLAVE, the connection string carries it too.
+                If EncriptarConexion(conn) Then
+                    _CadenaConexion = New SQLiteConnectionStringBuilder(_CadenaConexion) With {.Password = CLAVE}.ToString()
+                    conn.ConnectionString = _CadenaConexion
+                End If
                 Return conn
             Else
                 Throw New Exception("La cadena de conexión establecida no es válida")
@@ -113,15 +117,14 @@ Public MustInherit Class cConfiguracionBase(Of T As {Class, New})
         End If
 
         ' First tries the file with CLAVE. If that fails but the file opens without a password,
-        ' CLAVE is set on the file and added to the returned connection string.
+        ' CLAVE is set on the file and, when that succeeds, added to the returned connection string.
         If SePuedeConectar(String.Format("Data Source={0};Password={1}", eRutaFichero, CLAVE)) Then
             Return New SQLiteConnection(String.Format("Data Source={0};Password={1}", eRutaFichero, CLAVE))
         ElseIf SePuedeConectar(String.Format("Data Source={0};", eRutaFichero)) Then
             conn = New SQLiteConnection(String.Format("Data Source={0};", eRutaFichero))
-            EncriptarConexion(conn)
             ' The base string already ends with a semicolon, so appending gives "Data
             ' Source=...;Password=...".
-            conn.ConnectionString &= "Password=" & CLAVE
+            If EncriptarConexion(conn) Then conn.ConnectionString &= "Password=" & CLAVE
             Return conn
         Else
             ' Neither attempt opened the file. AbrirConexion then returns False for this Nothing.
@@ -265,6 +268,11 @@ Public MustInherit Class cConfiguracionBase(Of T As {Class, New})
         Dim Comando As New SQLiteCommand()
 
         For Each Activo As Mapeado In ObtenerDiccionario()
+            ' A key still at its default takes the next free value, so the object keeps the key of
+            ' its row and the next Guardar updates it.
+            If Activo.EsClave AndAlso Activo.ValorPorDefecto.Equals(CallByName(Instancia, Activo.CampoClase, CallType.Get)) Then
+                CallByName(Instancia, Activo.CampoClase, CallType.Set, ObtenerDataTable(New SQLiteCommand(String.Format("SELECT IFNULL(MAX({0}), 0) + 1 FROM {1}", Activo.CampoBaseDatos, _NombreTabla))).Rows(0)(0))
+            End If
             If Not String.IsNullOrEmpty(Campos) Then
                 Campos &= ", "
                 Valores &= ", "

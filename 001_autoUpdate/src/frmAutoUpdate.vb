@@ -181,6 +181,7 @@ Public Class frmAutoUpdate
             Try
                 System.IO.File.Move(rutaBBDD, rutaBBDD_DEF)
             Catch ex As Exception
+                escribirLog("Error al mover " & rutaBBDD & " a " & rutaBBDD_DEF, ex)
             End Try
 
             Try
@@ -199,7 +200,7 @@ Public Class frmAutoUpdate
 
                 ' Escribimos en memoria tantos buffers como necesitemos
 
-                cad = "mysql.exe -u root -p" & _BASE_DATOS_ROOT_PASS & " qfisio < bbdd.sql" 'line 1
+                cad = "mysql.exe -u root qfisio < bbdd.sql" 'line 1
                 objSW.WriteLine(cad)
 
                 ' El commit de escritura
@@ -207,14 +208,24 @@ Public Class frmAutoUpdate
 
                 ' Realizamos lo mismo para el archivo de actualización
                 miargumento = ""
+                Dim resultadoBBDD As ResultadoShell = Nothing
+                ' mysql takes the password from its environment, so it is neither in the file nor on its command line.
+                Environment.SetEnvironmentVariable("MYSQL_PWD", _BASE_DATOS_ROOT_PASS)
                 Try
-                    ShellandWait(rutaArchivoBAT, miargumento, rutaMysql, True, False, Nothing)
+                    resultadoBBDD = ShellandWait(rutaArchivoBAT, miargumento, rutaMysql, True, False, Nothing)
                 Catch ex As Exception
 
                 End Try
+                Environment.SetEnvironmentVariable("MYSQL_PWD", Nothing)
 
+                ' A script that did not run goes back where the next run looks for it.
                 Try
-                    System.IO.File.Delete(rutaBBDD_DEF)
+                    If resultadoBBDD IsNot Nothing AndAlso resultadoBBDD.EjecutadoCorrectamente AndAlso resultadoBBDD.ExitCode = 0 Then
+                        System.IO.File.Delete(rutaBBDD_DEF)
+                    Else
+                        escribirLog("Error al actualizar la base de datos con " & rutaBBDD)
+                        System.IO.File.Move(rutaBBDD_DEF, rutaBBDD)
+                    End If
                 Catch ex As Exception
                 End Try
 
@@ -233,7 +244,7 @@ Public Class frmAutoUpdate
             sSql = "UPDATE Usuarios SET seActualizo = 1 WHERE Id >= 1"
             ' creamos el comando de trabajo
             oCmd = New cComandoSQL_MySQL(_BASE_DATOS)
-            oCmd.ejecutarCONSULTA(sSql)
+            If oCmd.ejecutarCONSULTA(sSql) < 0 Then escribirLog("Error al marcar los usuarios como actualizados")
         Catch ex As Exception
 
         End Try

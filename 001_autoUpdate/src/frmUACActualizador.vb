@@ -88,14 +88,15 @@ Public Class frmUACActualizador
             Try
                 'Indicamos al usuario que insert la contrasea del Administrador
                 Process.Start(processStartInfo)
-                ' Process.Start does not wait, so this runs in the current, unelevated process.
-                PruebaEscritura()
+                ' The elevated copy carries on; this unelevated one ends.
+                End
             Catch ex As Exception
                 MsgBox(ex.Message)
                 MsgBox(ex.StackTrace)
             End Try
         Else
             MessageBox.Show("The process is running as administrator", "UAC")
+            PruebaEscritura()
         End If
 
     End Sub

@@ -53,6 +53,8 @@ Public Class cNetWork
         _laBarra.Value = _laBarra.Minimum
 
         For intI As Integer = 1 To 254
+            ' The caller's flag is read on every pass, so setting it during the scan stops it.
+            If _pararBusqueda Then iPararBusqueda = True
             If iPararBusqueda Then Exit For
 
             Dim laIP As String = AddressParts(0) & "." & AddressParts(1) & "." & AddressParts(2) & "." & intI
@@ -110,6 +112,7 @@ Public Class cNetWork
         cnx = BBDD.Conectar(strConfiguracionMySQL)
 
         If Not cnx Is Nothing Then
+            cnx.Close()
             ListaEquipos(CInt(sender)).Servidor = True
             ListaEquipos(CInt(sender)).Busy = False
             iPararBusqueda = True

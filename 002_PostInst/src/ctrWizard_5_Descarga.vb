@@ -396,9 +396,10 @@ Public Class ctrWizard_5_Descarga
         Dim MD5_CALCULADO As String = ""
         If System.IO.File.Exists(Ruta) Then
             Try
-                Dim sr As New StreamReader(Ruta)
-                MD5_CALCULADO = sr.ReadLine.Trim
-                sr.Close()
+                Using sr As New StreamReader(Ruta)
+                    MD5_CALCULADO = sr.ReadLine.Trim
+                    sr.Close()
+                End Using
             Catch ex As Exception
 
             End Try
@@ -415,6 +416,7 @@ Public Class ctrWizard_5_Descarga
 
     Private Sub btnRepetir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRepetir.Click
         btnRepetir.Visible = False
+        CargarDatosMaestros()
         tInicio_Tick(Nothing, Nothing)
     End Sub
 End Class

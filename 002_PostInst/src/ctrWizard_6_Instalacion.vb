@@ -843,9 +843,10 @@ Public Class ctrWizard_6_Instalacion
 
     ''' <summary>
     ''' Reuses the tick handler. Because successful components were removed from the pending list,
-    ''' only the failed ones are attempted again.
+    ''' only the failed ones are attempted again, with Next and Back disabled as on the first pass.
     ''' </summary>
     Private Sub btnRepetir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRepetir.Click
+        Me.CargarDatosMaestros()
         Me.tInicio_Tick(Nothing, Nothing)
     End Sub
 

@@ -379,6 +379,7 @@ Public Class frmPostInst
                             reg = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\RunOnce", True)
                             'Guardamos el valor en el registro
                             reg.SetValue("Qclinicas", Instalacion.modInstalacionGeneral._RUTA_EJECUTABLE)
+                            reg.Close()
                         Catch ex As System.Exception
                         End Try
                     End If

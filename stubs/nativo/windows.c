@@ -67,12 +67,12 @@ unsigned int GetSystemWow64Directory(char *buffer, unsigned int capacidad)
     return (unsigned int)strlen(carpeta);
 }
 
-long long ExitWindowsEx(long long opciones, long long reservado)
+int ExitWindowsEx(int opciones, int reservado)
 {
     const char *registro = getenv("REGISTRO_STUBS");
     FILE *f = registro ? fopen(registro, "a") : NULL;
     if (!f) return 0;
-    fprintf(f, "ExitWindowsEx %lld %lld\n", opciones, reservado);
+    fprintf(f, "ExitWindowsEx %d %d\n", opciones, reservado);
     fclose(f);
     return 1;
 }

@@ -127,9 +127,17 @@ Module modDebug
                 
             End Using
             
-            Dim SubirFichero As New System.Net.WebClient()
-            SubirFichero.Headers.Add("Content-Type", "binary/octet-stream")
-            SubirFichero.UploadFile(New Uri("http://errores.example/xhandler/Handler.php?prg=Autoupdate_Qclinicas&Version=" & My.Application.Info.Version.ToString()), "POST", NombreFichero)
+            ' A server that cannot be reached or answers an error leaves the report in the log, not a new exception.
+            Try
+                Using SubirFichero As New System.Net.WebClient()
+                    SubirFichero.Headers.Add("Content-Type", "binary/octet-stream")
+                    SubirFichero.UploadFile(New Uri("http://errores.example/xhandler/Handler.php?prg=Autoupdate_Qclinicas&Version=" & My.Application.Info.Version.ToString()), "POST", NombreFichero)
+                End Using
+            Catch ex As Exception
+                escribirLog("Error al enviar el informe de error", ex)
+            Finally
+                My.Computer.FileSystem.DeleteFile(NombreFichero)
+            End Try
             
         End If
     End Sub

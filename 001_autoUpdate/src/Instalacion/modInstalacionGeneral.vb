@@ -8,7 +8,7 @@ Module modInstalacionGeneral
     Public Const EWX_SHUTDOWN As Integer = 1
     Public Const EWX_REBOOT As Integer = 2
     Public Const EWX_FORCE As Integer = 4
-    Public Declare Function ExitWindows Lib "User32" Alias "ExitWindowsEx" (ByVal dwOptions As Long, ByVal dwReserved As Long) As Long
+    Public Declare Function ExitWindows Lib "User32" Alias "ExitWindowsEx" (ByVal dwOptions As Integer, ByVal dwReserved As Integer) As Integer
     
     #End Region
 
@@ -42,6 +42,7 @@ Module modInstalacionGeneral
             Try
                 IO.Directory.CreateDirectory(_RUTA_COMPONENTES)
             Catch ex As Exception
+                DEBUG.modDebug.escribirLog("Error al crear el directorio : " & _RUTA_COMPONENTES, ex)
 
             End Try
         End If

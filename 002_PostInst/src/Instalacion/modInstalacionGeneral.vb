@@ -9,7 +9,7 @@ Module modInstalacionGeneral
     Public Const EWX_REBOOT As Integer = 2
     Public Const EWX_FORCE As Integer = 4
 
-    Public Declare Ansi Function ExitWindows Lib "User32" Alias "ExitWindowsEx" (ByVal dwOptions As Long, ByVal dwReserved As Long) As Long
+    Public Declare Ansi Function ExitWindows Lib "User32" Alias "ExitWindowsEx" (ByVal dwOptions As Integer, ByVal dwReserved As Integer) As Integer
 
     Public _RUTA_EJECUTABLE As String = ""
     Public _RUTA_INSTALACION As String = ""

@@ -18,6 +18,7 @@ Public Module modAccess
         Try
             key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Office\14.0\Access Connectivity Engine\InstallRoot")
             If key IsNot Nothing Then
+                key.Close()
                 Return True
             End If
                 
@@ -30,6 +31,7 @@ Public Module modAccess
         Try
             key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\Wow6432Node\Microsoft\Office\14.0\Access Connectivity Engine\InstallRoot")
             If key IsNot Nothing Then
+                key.Close()
                 Return True
             End If
         

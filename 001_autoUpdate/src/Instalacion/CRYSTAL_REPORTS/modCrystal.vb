@@ -20,6 +20,7 @@ Public Module modCrystal
         Try
             key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\SAP Business Objects\Crystal Reports for .NET Framework 4.0\Crystal Reports")
             If key IsNot Nothing Then
+                key.Close()
                 Return True
             End If
                 
@@ -32,6 +33,7 @@ Public Module modCrystal
         Try
             key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\SAP BusinessObjects\Crystal Reports for .NET Framework 4.0\Crystal Reports")
             If key IsNot Nothing Then
+                key.Close()
                 Return True
             End If
             

@@ -18,13 +18,14 @@ Public Module modMySQL
 
         If _FORZAR_MYSQL = True Then Return False
         Try
-            Dim sc As New ServiceProcess.ServiceController(Sistema.Configuracion.modSistema._NOMBRE_SERVICIO)
-            If sc IsNot Nothing Then
-                If sc.ServiceName.ToUpper.Contains(Sistema.Configuracion.modSistema._NOMBRE_SERVICIO.ToUpper) Then
-                    Return True
+            Using sc As New ServiceProcess.ServiceController(Sistema.Configuracion.modSistema._NOMBRE_SERVICIO)
+                If sc IsNot Nothing Then
+                    If sc.ServiceName.ToUpper.Contains(Sistema.Configuracion.modSistema._NOMBRE_SERVICIO.ToUpper) Then
+                        Return True
+                    End If
+                    Return False
                 End If
-                Return False
-            End If
+            End Using
             
         Catch ex As Exception
             return false

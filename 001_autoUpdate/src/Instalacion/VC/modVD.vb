@@ -22,16 +22,19 @@ Public Module modVD
             
             Dim key As Microsoft.Win32.RegistryKey = Nothing
         
+            ' The component is both runtimes: without 2005 it is missing, whatever 2010 says.
             Try
                 key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\DevDiv\VC\Servicing\8.0\RED\1033")
-                If key.GetValue("Install").ToString = "1" Then
-                    Return True
+                If key.GetValue("Install").ToString <> "1" Then
+                    Return False
                 End If
                 
             Catch ex As ArgumentException
-                
+                Return False
             Catch ex1 As NullReferenceException
-                
+                Return False
+            Finally
+                If key IsNot Nothing Then key.Close()
             End Try
             
             Try
@@ -44,6 +47,8 @@ Public Module modVD
                 Return False
             Catch ex1 As NullReferenceException
                 Return False
+            Finally
+                If key IsNot Nothing Then key.Close()
             End Try
             
             Return False

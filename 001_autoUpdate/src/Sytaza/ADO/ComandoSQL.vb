@@ -40,7 +40,7 @@ Namespace Sytaza.ADO
             escritura.Write(laConsulta)
             escritura.Close()
             ' Shell with False does not wait for the editor to close.
-            Shell("C:\Program Files (x86)\Notepad++\notepad++.exe " & archivoTemporal, AppWinStyle.NormalFocus, False)
+            Shell("C:\Program Files (x86)\Notepad++\notepad++.exe """ & archivoTemporal & """", AppWinStyle.NormalFocus, False)
         End Sub
 
         Public Shared Function QuitarComillas(ByVal cadena As String) As String

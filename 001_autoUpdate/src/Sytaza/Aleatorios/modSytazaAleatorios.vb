@@ -27,7 +27,7 @@ Module modSytazaAleatorios
 
         For i As Integer = 0 To NumeroCaracteres - 1
 Generar:
-            NumeroAleatorio = modSytazaAleatorios.NumeroAleatorio(Minimo, Maximo)
+            NumeroAleatorio = modSytazaAleatorios.NumeroAleatorio(Minimo, Maximo + 1)
             If SoloAlfanumericos Then
                 ' Rejects the symbols between the digits, the capitals and the small letters, and
                 ' draws again without advancing i.

@@ -27,6 +27,7 @@ Public Class cZIP
         End If
 
         Dim fichero As String
+        Dim inputFIC As System.IO.FileStream = Nothing
         ' FileMode.Create replaces any file that already has this name.
         Dim salidaZIP As ZipOutputStream = New ZipOutputStream(System.IO.File.Open(zipFic, IO.FileMode.Create))
 
@@ -45,7 +46,7 @@ Public Class cZIP
                 If System.IO.File.Exists(fichero) Then
 
                     ' 1) Leemos el fichero de disco como un flujo
-                    Dim inputFIC As System.IO.FileStream = System.IO.File.OpenRead(fichero)
+                    inputFIC = System.IO.File.OpenRead(fichero)
 
                     ' 2) De dicho flujo lo pasamos a un array de bytes
                     Dim buffer(Convert.ToInt32(inputFIC.Length - 1)) As Byte
@@ -80,7 +81,7 @@ Public Class cZIP
                 End If
 
             Catch ex As Exception
-
+                If inputFIC IsNot Nothing Then inputFIC.Close()
             End Try
 
         Next

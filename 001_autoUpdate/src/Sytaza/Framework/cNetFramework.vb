@@ -47,6 +47,7 @@ Public Class cNetFramework
          If major_ = "2" And minor_ = "0" Then
             key = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\NET Framework Setup\NDP\" + fullversion, False)
             Dim SPVersion As String = key.GetValue("SP").ToString
+            key.Close()
             ' An SP value of "0" means no service pack, which is reported as "".
             If SPVersion <> "0" Then
                Return SPVersion
@@ -79,6 +80,7 @@ Public Class cNetFramework
             Catch ex As ArgumentException
             Catch e As NullReferenceException
             End Try
+            If n_fKey IsNot Nothing Then n_fKey.Close()
             Try
                n_fKey = Registry.LocalMachine.OpenSubKey("Software\Microsoft\NET Framework Setup\NDP\v4\Full")
                If n_fKey.GetValue("Install").ToString = "1" Then

@@ -23,6 +23,8 @@ Namespace Sytaza.ProcesadoaresYSO
 
                 resultado = cpu.Item("AddressWidth").ToString()
             Next
+            collection.Dispose()
+            searcher.Dispose()
 
             Return resultado
         End Function

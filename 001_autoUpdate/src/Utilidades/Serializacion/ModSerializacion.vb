@@ -29,7 +29,7 @@ Module modSerializacion
         If String.IsNullOrEmpty(RutaArchivo) Then Return Nothing
         If Not My.Computer.FileSystem.FileExists(RutaArchivo) Then Return Nothing
 
-        Dim fs As FileStream = New FileStream(RutaArchivo, FileMode.Open)
+        Dim fs As FileStream = New FileStream(RutaArchivo, FileMode.Open, FileAccess.Read)
 
         Try
             Return DesSerializarClase(fs)

@@ -21,6 +21,7 @@ Public Module modAccess
             regkey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Office\14.0\Access Connectivity Engine\InstallRoot")
 
             If regkey Is Nothing = False Then
+                regkey.Close()
                 Return True
             End If
         Catch ex1 As ArgumentException
@@ -31,6 +32,7 @@ Public Module modAccess
             regkey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Wow6432Node\Microsoft\Office\14.0\Access Connectivity Engine\InstallRoot")
 
             If regkey Is Nothing = False Then
+                regkey.Close()
                 Return True
             End If
         Catch ex2 As ArgumentException

@@ -24,6 +24,7 @@ Public Module modCrystal
             regkey = Registry.LocalMachine.OpenSubKey("SOFTWARE\SAP Business Objects\Crystal Reports for .NET Framework 4.0\Crystal Reports")
 
             If regkey Is Nothing = False Then
+                regkey.Close()
                 Return True
             End If
         Catch ex As ArgumentException
@@ -34,6 +35,7 @@ Public Module modCrystal
             regkey = Registry.LocalMachine.OpenSubKey("SOFTWARE\SAP BusinessObjects\Crystal Reports for .NET Framework 4.0\Crystal Reports")
 
             If regkey Is Nothing = False Then
+                regkey.Close()
                 Return True
             End If
         Catch ex As ArgumentException

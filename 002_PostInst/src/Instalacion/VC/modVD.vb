@@ -28,14 +28,19 @@ Public Module modVD
 
         Dim regkey As RegistryKey = Nothing
 
+        ' The component is both runtimes: without 2005 it is missing, whatever 2010 says.
         Try
             regkey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\DevDiv\VC\Servicing\8.0\RED\1033")
 
-            If regkey.GetValue("Install").ToString = "1" Then
-                Return True
+            If regkey.GetValue("Install").ToString <> "1" Then
+                Return False
             End If
         Catch ex1 As ArgumentException
+            Return False
         Catch ex As System.NullReferenceException
+            Return False
+        Finally
+            If regkey IsNot Nothing Then regkey.Close()
         End Try
 
         Try
@@ -48,6 +53,8 @@ Public Module modVD
             Return False
         Catch ex As System.NullReferenceException
             Return False
+        Finally
+            If regkey IsNot Nothing Then regkey.Close()
         End Try
 
         Return False

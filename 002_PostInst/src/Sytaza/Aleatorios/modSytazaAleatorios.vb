@@ -31,7 +31,7 @@ Module modSytazaAleatorios
 Repetir:
             ' A rejected code jumps back here without advancing the counter, so the result always
             ' has exactly NumeroCaracteres characters.
-            Caracter = NumeroAleatorio(CaracterIni, CaracterFin)
+            Caracter = NumeroAleatorio(CaracterIni, CaracterFin + 1)
             If SoloAlfanumericos Then
                 ' Rejects 0x3A-0x40 and 0x5B-0x60, the symbols between digits and upper-case and
                 ' between upper- and lower-case letters.

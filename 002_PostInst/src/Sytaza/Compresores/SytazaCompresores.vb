@@ -28,6 +28,7 @@ Module SytazaCompresores
         End If
 
         Dim Fichero As String
+        Dim Compresor As Zip.ZipOutputStream = Nothing
 
         Try
             If Not BarraProgreso Is Nothing Then
@@ -52,7 +53,8 @@ Module SytazaCompresores
             End If
 
 
-            Dim Compresor As New Zip.ZipOutputStream(IO.File.Open(FicheroSalida, IO.FileMode.Create))
+            ' Without SobreescribirDestino an existing file is not replaced: CreateNew fails on it.
+            Compresor = New Zip.ZipOutputStream(IO.File.Open(FicheroSalida, If(SobreescribirDestino, IO.FileMode.Create, IO.FileMode.CreateNew)))
 
             Compresor.SetLevel(NivelCompresion)
 
@@ -97,6 +99,7 @@ Module SytazaCompresores
 
         Catch ex As Exception
             ' Any failure is rewrapped with the original kept as InnerException.
+            If Not Compresor Is Nothing Then Compresor.Close()
             Throw New Exception("Se ha producido un error al comprimir los ficheros.", ex)
         End Try
 
@@ -119,7 +122,8 @@ Module SytazaCompresores
             ListaFicheros.Add(f.FullName)
         Next
 
-        Return ComprimirFicheros(ListaFicheros, Carpeta, BarraProgreso, LabelEstado, FicheroSalida, NivelCompresion, True)
+        ' The listed names are full paths, so the base is the folder's full path without a final separator.
+        Return ComprimirFicheros(ListaFicheros, di.FullName.TrimEnd(IO.Path.DirectorySeparatorChar, IO.Path.AltDirectorySeparatorChar), BarraProgreso, LabelEstado, FicheroSalida, NivelCompresion, True)
 
 
     End Function
@@ -233,7 +237,7 @@ Module SytazaCompresores
                         End Try
                     End If
 
-                    Dim fs As System.IO.FileStream
+                    Dim fs As System.IO.FileStream = Nothing
 
                     Try 'Zip original directoria "Subfichero.txt" - descomprimido - \Subdir\Subfichero.txt
 
@@ -259,6 +263,7 @@ Module SytazaCompresores
                         fs.Close()
 
                     Catch ex As Exception
+                        If fs IsNot Nothing Then fs.Close()
                         Dim mie As String = "No se ha podido descromprimir el fichero " & FicheroSalidaCompleto
                         Throw New Exception(mie, ex)
                     End Try

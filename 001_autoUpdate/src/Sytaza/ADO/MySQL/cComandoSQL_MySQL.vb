@@ -98,8 +98,9 @@ Public Class cComandoSQL_MySQL
     ''' Other exceptions propagate.
     ''' </summary>
     Public Function compruebaConexion(ByVal eConfiguracionConexion As strConfiguracionBBDD, ByVal eTabla As String) As Boolean Implements IComandoSQL.compruebaConexion
+        Dim connection As MySqlConnection = Nothing
         Try
-            Dim connection As MySqlConnection = Conectar(eConfiguracionConexion)
+            connection = Conectar(eConfiguracionConexion)
             If connection IsNot Nothing Then
                 Dim strConsulta As String
                 Dim sqlCommand As MySqlCommand
@@ -113,6 +114,8 @@ Public Class cComandoSQL_MySQL
             End If
         Catch ex As MySqlException
             Return False
+        Finally
+            If connection IsNot Nothing Then connection.Close()
         End Try
     End Function
 
@@ -227,11 +230,15 @@ Public Class cComandoSQL_MySQL
         Else
             parametros.Add(New MySqlParameter("@pCondicion", CStr(eValorCampo)))
         End If
+        If conn Is Nothing Then Return False
         sqlCommand = New MySqlCommand(SQL, conn)
         sqlCommand.Parameters.AddRange(parametros.ToArray())
-        retorno = sqlCommand.ExecuteNonQuery()
-        conn.Close()
-        sqlCommand.Dispose()
+        Try
+            retorno = sqlCommand.ExecuteNonQuery()
+        Finally
+            conn.Close()
+            sqlCommand.Dispose()
+        End Try
         Return If(retorno > 0, True, False)
 
     End Function
@@ -311,7 +318,7 @@ Public Class cComandoSQL_MySQL
     ''' </summary>
     Public Function obtenerValor_1_a(eConfiguracionConexion As strConfiguracionBBDD, ByVal eConsulta As String, ByVal eColumna As String) As String Implements IComandoSQL.obtenerValor_1_a
         Dim retorno As String = ""
-        Dim reader As MySqlDataReader
+        Dim reader As MySqlDataReader = Nothing
         Try
             reader = obtenerReader(eConfiguracionConexion, eConsulta)
             If reader IsNot Nothing Then
@@ -322,6 +329,7 @@ Public Class cComandoSQL_MySQL
             End If
         Catch ex As Exception
         Finally
+            If reader IsNot Nothing Then reader.Close()
         End Try
         Return retorno
     End Function
@@ -348,6 +356,7 @@ Public Class cComandoSQL_MySQL
                     reader = sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
                 End If
             Catch ex As Exception
+                conn.Close()
             End Try
         End If
 
@@ -423,6 +432,7 @@ Public Class cComandoSQL_MySQL
                     listadoTablas.Add(reader.Item(0))
                 End If
             End While
+            reader.Close()
         End If
         Return listadoTablas
     End Function

@@ -45,7 +45,7 @@ Public Module modSytazaSeguridadCriptografia
             Dim MD5Hasher As New MD5CryptoServiceProvider
             Dim Bytes() As Byte
             Dim Respuesta As String = ""
-            Dim Fichero As FileStream
+            Dim Fichero As FileStream = Nothing
 
             Try
                 Fichero = File.Open(RutaFichero, FileMode.Open, FileAccess.Read)
@@ -54,6 +54,7 @@ Public Module modSytazaSeguridadCriptografia
                 Respuesta = BitConverter.ToString(Bytes)
                 Respuesta = Respuesta.Replace("-", "")
             Catch ex As Exception
+                If Fichero IsNot Nothing Then Fichero.Close()
                 Throw New Exception("Error en el cálculo MD5 del fichero", ex)
             End Try
 
@@ -130,9 +131,13 @@ Public Module modSytazaSeguridadCriptografia
         Catch ex As Exception
             Throw ex
         Finally
-            If Not ficheroDescifrado Is Nothing Then ficheroDescifrado.Close()
-            If Not ficheroEncriptado Is Nothing Then ficheroEncriptado.Close()
-            If Not ficheroDesencriptado Is Nothing Then ficheroDesencriptado.Close()
+            ' A wrong password makes the last block fail in Close; the files are closed all the same.
+            Try
+                If Not ficheroDescifrado Is Nothing Then ficheroDescifrado.Close()
+            Finally
+                If Not ficheroEncriptado Is Nothing Then ficheroEncriptado.Close()
+                If Not ficheroDesencriptado Is Nothing Then ficheroDesencriptado.Close()
+            End Try
         End Try
     End Function
 
@@ -142,7 +147,7 @@ Public Module modSytazaSeguridadCriptografia
         Dim bytDataToHash(intLength) As Byte
 
         For i As Integer = 0 To chrData.GetUpperBound(0)
-            bytDataToHash(i) = CByte(Asc(chrData(i)))
+            bytDataToHash(i) = CByte(Asc(chrData(i)) And &HFF)
         Next
 
         Dim SHA512 As New SHA512Managed
@@ -161,7 +166,7 @@ Public Module modSytazaSeguridadCriptografia
         Dim bytDataToHash(intLength) As Byte
 
         For i As Integer = 0 To chrData.GetUpperBound(0)
-            bytDataToHash(i) = CByte(Asc(chrData(i)))
+            bytDataToHash(i) = CByte(Asc(chrData(i)) And &HFF)
         Next
         Dim SHA512 As New SHA512Managed
         Dim bytResult() As Byte = SHA512.ComputeHash(bytDataToHash)

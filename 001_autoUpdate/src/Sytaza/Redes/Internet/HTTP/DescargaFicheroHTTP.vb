@@ -10,6 +10,10 @@ Public Class DescargaFicheroHTTP
     Private WithEvents ClienteWeb As WebClient
 
     Public Descargando As Boolean
+    ''' <summary>
+    ''' The error an asynchronous download ended with, or Nothing.
+    ''' </summary>
+    Public ErrorDescarga As Exception
 
     Public Enum MetodosDescarga
         Sync = 1
@@ -46,6 +50,7 @@ Public Class DescargaFicheroHTTP
                 ClienteWeb.DownloadFileAsync(New Uri(urlRemota), archivoLocal)
             ElseIf MetodoDescarga = MetodosDescarga.Sync Then
                 ClienteWeb.DownloadFile(New Uri(urlRemota), archivoLocal)
+                ClienteWeb.Dispose()
                 Descargando = False
             End If
         Catch ex As Exception
@@ -62,6 +67,7 @@ Public Class DescargaFicheroHTTP
 
     Private Sub DescargaCompleta(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs) Handles ClienteWeb.DownloadFileCompleted
         Try
+            ErrorDescarga = e.Error
             If Not (BarraProgreso Is Nothing) Then
                 BarraProgreso.Value = 0
             End If
@@ -98,6 +104,7 @@ Public Module modSytazaInternetHTTP
             Do While descargador.Descargando = True
                 Application.DoEvents()
             Loop
+            If descargador.ErrorDescarga IsNot Nothing Then Throw descargador.ErrorDescarga
 
             If (System.IO.File.Exists(rutaLocal)) Then
                 If nombreFichero = "" Then
@@ -105,6 +112,7 @@ Public Module modSytazaInternetHTTP
                 End If
 
                 Dim rutaDefinitiva As String = IO.Path.Combine(directorioDestino, nombreFichero)
+                If IO.File.Exists(rutaDefinitiva) Then IO.File.Delete(rutaDefinitiva)
                 IO.File.Move(rutaLocal, rutaDefinitiva)
             End If
         Catch ex As Exception

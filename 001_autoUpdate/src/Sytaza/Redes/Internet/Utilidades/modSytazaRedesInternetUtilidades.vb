@@ -46,6 +46,7 @@ Module modSytazaRedesInternetUtilidades
                 Dim uriString As String = "http://www.google.com"
                 Dim uriAddress As New Uri(uriString)
                 Dim webreq As HttpWebRequest = CType(WebRequest.Create(uriAddress), HttpWebRequest)
+                webreq.Timeout = eTimeOut
                 Dim webresp As HttpWebResponse = CType(webreq.GetResponse(), HttpWebResponse)
                 Dim lectura As Stream = webresp.GetResponseStream()
                 Dim laRespuesta As String = New StreamReader(lectura).ReadToEnd

@@ -40,14 +40,14 @@ Public Class Componentes
         Return f
     End Function
 
-    ''' <summary>Clicks a step's Repetir, answers No again, and tells whether Next was enabled while the retry ran.</summary>
-    Private Function SiguienteActivoAlRepetir(ByVal f As frmPostInst, ByVal repetir As Button) As Boolean
-        Dim activo As Boolean = True
-        Using reloj As Timer = AlAbrirse(Function(d) d.Text = "Error en componentes",
-                                         Sub(d)
-                                             activo = f.btnSiguiente.Enabled
-                                             Todos(Of Button)(d).First(Function(b) b.Text.Replace("&", "") = "No").PerformClick()
-                                         End Sub)
+    ''' <summary>
+    ''' Clicks a step's Repetir, answers No again, and tells whether Next was enabled while the retry
+    ''' worked, each time it showed a status in info (out of the question's modal loop).
+    ''' </summary>
+    Private Function SiguienteActivoAlRepetir(ByVal f As frmPostInst, ByVal repetir As Button, ByVal info As Control) As Boolean
+        Dim activo As Boolean = False
+        AddHandler info.TextChanged, Sub() activo = activo OrElse f.btnSiguiente.Enabled
+        Using reloj As Timer = Responder("Error en componentes", "No")
             repetir.PerformClick()
         End Using
         Return activo
@@ -103,7 +103,8 @@ Public Class Componentes
         Try
             Using f As frmPostInst = Asistente(TipoInstalacion.Cliente, Function(a) TypeOf a.pControl.Controls(0) Is ctrWizard_6_Instalacion AndAlso CType(a.pControl.Controls(0), ctrWizard_6_Instalacion).btnRepetir.Visible)
                 Assert.IsType(Of ctrWizard_6_Instalacion)(f.pControl.Controls(0))
-                Assert.False(SiguienteActivoAlRepetir(f, CType(f.pControl.Controls(0), ctrWizard_6_Instalacion).btnRepetir))
+                Dim paso As ctrWizard_6_Instalacion = CType(f.pControl.Controls(0), ctrWizard_6_Instalacion)
+                Assert.False(SiguienteActivoAlRepetir(f, paso.btnRepetir, paso.lblInfo))
                 Assert.Equal({ctrComponentes.enmComponente.Programa}, f.listaComponentesInstalar.ToArray())
             End Using
         Finally
@@ -124,7 +125,8 @@ Public Class Componentes
             Using f As frmPostInst = Asistente(TipoInstalacion.Cliente, Function(a) TypeOf a.pControl.Controls(0) Is ctrWizard_5_Descarga AndAlso CType(a.pControl.Controls(0), ctrWizard_5_Descarga).btnRepetir.Visible)
                 Assert.IsType(Of ctrWizard_5_Descarga)(f.pControl.Controls(0))
                 Assert.Equal("&Salir", f.btnSiguiente.Text)
-                Assert.False(SiguienteActivoAlRepetir(f, CType(f.pControl.Controls(0), ctrWizard_5_Descarga).btnRepetir))
+                Dim paso As ctrWizard_5_Descarga = CType(f.pControl.Controls(0), ctrWizard_5_Descarga)
+                Assert.False(SiguienteActivoAlRepetir(f, paso.btnRepetir, paso.lblInfo))
             End Using
             Assert.Equal(#1/1/2020#, File.GetLastWriteTime(previo))
         Finally

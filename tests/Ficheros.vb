@@ -70,7 +70,7 @@ Public Class Ficheros
     <Fact>
     Public Sub LaDescargaDeUnFicheroQueNoExisteTermina()
         Dim destino As String = Path.Combine(Nueva(), "no.txt")
-        Dim descarga As New DescargaFicheroHTTP(DescargaFicheroHTTP.MetodosDescarga.UsandoWEBClient)
+        Dim descarga As New DescargaFicheroHTTP(DescargaFicheroHTTP.MetodosDescarga.Async)
         descarga.IniciarDescarga("http://descargas.example/no/existe.txt", destino)
         Dim limite As Date = Now.AddSeconds(30)
         While descarga.Descargando AndAlso Now < limite

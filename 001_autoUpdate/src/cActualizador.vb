@@ -775,7 +775,7 @@ Public Class cActualizador
         If Not laVentana Is Nothing Then
             laVentana.mostrarMensaje("Descargando " & elNombreFichero & "...")
         End If
-        Dim wc As New Sytaza.Redes.Internet.HTTP.DescargaFicheroHTTP(DescargaFicheroHTTP.MetodosDescarga.UsandoWEBClient)
+        Dim wc As New Sytaza.Redes.Internet.HTTP.DescargaFicheroHTTP(DescargaFicheroHTTP.MetodosDescarga.Async)
         wc.IniciarDescarga(URI_DESCARGA, laRutaTEMP)
         While wc.Descargando
             Application.DoEvents()
@@ -797,7 +797,7 @@ Public Class cActualizador
 
     Public Shared Function comprobarCRC(ByVal eURI As String, ByVal eFichero As String, Optional ByRef laVentana As Object = Nothing) As Boolean
         Dim rutaTemp As String = Sytaza.Ficheros.modSytazaFicheros.obtenerFicheroTemporal
-        Dim cliente As New Sytaza.Redes.Internet.HTTP.DescargaFicheroHTTP(DescargaFicheroHTTP.MetodosDescarga.UsandoWEBClient)
+        Dim cliente As New Sytaza.Redes.Internet.HTTP.DescargaFicheroHTTP(DescargaFicheroHTTP.MetodosDescarga.Async)
         cliente.IniciarDescarga(eURI, rutaTemp)
         While cliente.Descargando
             Application.DoEvents()

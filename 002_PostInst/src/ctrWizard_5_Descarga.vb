@@ -360,7 +360,7 @@ Public Class ctrWizard_5_Descarga
         lblInfo.Text = "Descargando " & FICHERO_DESCARGA & "..."
         lblInfo.Refresh()
 
-        With New autoUpdate.Sytaza.Redes.Internet.HTTP.DescargaFicheroHTTP(autoUpdate.Sytaza.Redes.Internet.HTTP.DescargaFicheroHTTP.MetodosDescarga.VBNet, pb2)
+        With New autoUpdate.Sytaza.Redes.Internet.HTTP.DescargaFicheroHTTP(autoUpdate.Sytaza.Redes.Internet.HTTP.DescargaFicheroHTTP.MetodosDescarga.Async, pb2)
             .IniciarDescarga(URI_DESCARGA, RUTA_DESCARGA)
             While .Descargando
                 Application.DoEvents()
@@ -386,7 +386,7 @@ Public Class ctrWizard_5_Descarga
     Private Function comprobarCRC(ByVal eURI As String, ByVal eFichero As String) As Boolean
         Dim Ruta As String = Ficheros.obtenerFicheroTemporal
 
-        With New autoUpdate.Sytaza.Redes.Internet.HTTP.DescargaFicheroHTTP(autoUpdate.Sytaza.Redes.Internet.HTTP.DescargaFicheroHTTP.MetodosDescarga.VBNet, pb2)
+        With New autoUpdate.Sytaza.Redes.Internet.HTTP.DescargaFicheroHTTP(autoUpdate.Sytaza.Redes.Internet.HTTP.DescargaFicheroHTTP.MetodosDescarga.Async, pb2)
             .IniciarDescarga(eURI, Ruta)
             While .Descargando
                 Application.DoEvents()

@@ -18,9 +18,6 @@ Public Class DescargaFicheroHTTP
     Public Enum MetodosDescarga
         Sync = 1
         Async = 2
-        ' Los dos nombres con que la llaman sus usuarios: la descarga asíncrona del WebClient.
-        UsandoWEBClient = Async
-        VBNet = Async
     End Enum
 
     Public MetodoDescarga As MetodosDescarga

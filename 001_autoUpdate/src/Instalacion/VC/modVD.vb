@@ -16,7 +16,7 @@ Public Module modVD
         
         Public _FORZAR_VC As Boolean = False
         
-        Public Function EstaInstaldo() As Boolean
+        Public Function EstaInstalado() As Boolean
             If _FORZAR_VC = True Then Return False
             If Sytaza.ProcesadoaresYSO.SO.esWin64() Then Return False
             

@@ -11,7 +11,7 @@ Public Module modWIC
     Public _INSTALL_ARG As String = "/q"
     Public _FORZAR_WIC As Boolean = false
 
-    Public Function EstaInstaldo() As Boolean
+    Public Function EstaInstalado() As Boolean
 
         If _FORZAR_WIC = true Then Return False
         Dim CarpetaWin As String = Sytaza.Ficheros.CarpetasEspeciales.SytazaFicherosCarpetasEspeciales.ObtenerRutaCarpetaEspecial(Sytaza.Ficheros.CarpetasEspeciales.SytazaFicherosCarpetasEspeciales.mceIDLPaths.CSIDL_SYSTEM)

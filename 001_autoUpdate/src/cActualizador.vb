@@ -190,7 +190,7 @@ Public Class cActualizador
 
     Private Sub fileDownloader_DownloadProgressChanged(sender As Object, e As System.Net.DownloadProgressChangedEventArgs) Handles fileDownloader.DownloadProgressChanged
         If iMostrarProgreso Then
-            fijarBarra(Convert.ToInt32(e.ProgressPercentage))
+            fijarBarra(e.ProgressPercentage)
         End If
     End Sub
 
@@ -199,8 +199,7 @@ Public Class cActualizador
             If iMostrarProgreso Then
                 fijarBarra(0)
             End If
-            If fileDownloader Is Nothing Then
-            Else
+            If fileDownloader IsNot Nothing Then
                 fileDownloader.Dispose()
             End If
         Catch ex As Exception
@@ -296,8 +295,7 @@ Public Class cActualizador
         existeComunicacionServidor = HayInternet(False)
 
         If (existeComunicacionServidor) Then
-            Dim laPaginaUpdate As String = ""
-            laPaginaUpdate = "http://servidor-actualizaciones.example/descargas/actualizaciones/dir".ToString.Replace("\", "/")
+            Dim laPaginaUpdate As String = "http://servidor-actualizaciones.example/descargas/actualizaciones/dir"
             Dim rutaTemp As String = Sytaza.Ficheros.modSytazaFicheros.obtenerFicheroTemporal
 
             Try

@@ -3,15 +3,13 @@ Imports System.Windows.Forms
 Namespace Sytaza.Presentacion
 Module SytazaPresentacion
 #Region "Colores"
-    Private losColores() As Color = {Color.FromArgb(CType(CType(83, Byte), Integer), CType(CType(83, Byte), Integer), CType(CType(83, Byte), Integer)), _
-                                     Color.FromArgb(CType(CType(228, Byte), Integer), CType(CType(136, Byte), Integer), CType(CType(53, Byte), Integer)), _
-                                     Color.FromArgb(CType(CType(252, Byte), Integer), CType(CType(207, Byte), Integer), CType(CType(154, Byte), Integer)), _
-                                     Color.FromArgb(CType(CType(30, Byte), Integer), CType(CType(90, Byte), Integer), CType(CType(121, Byte), Integer)), _
-                                     Color.FromArgb(CType(CType(2, Byte), Integer), CType(CType(70, Byte), Integer), CType(CType(105, Byte), Integer))}
+    Private losColores() As Color = {Color.FromArgb(83, 83, 83), _
+                                     Color.FromArgb(228, 136, 53), _
+                                     Color.FromArgb(252, 207, 154), _
+                                     Color.FromArgb(30, 90, 121), _
+                                     Color.FromArgb(2, 70, 105)}
 
-    Public colorResalte As Color = Color.FromArgb(CType(CType(252, Byte), Int32), _
-                                    CType(CType(207, Byte), Int32), _
-                                    CType(CType(154, Byte), Int32))
+    Public colorResalte As Color = Color.FromArgb(252, 207, 154)
 
     Public Enum enmColores
         enmGrisTitulo
@@ -22,11 +20,11 @@ Module SytazaPresentacion
     End Enum
     Public Function obtenerColor(elColor As enmColores) As Color
         Select Case elColor
-            Case enmColores.enmAzul : Return Color.FromArgb(CType(CType(30, Byte), Integer), CType(CType(90, Byte), Integer), CType(CType(121, Byte), Integer))
-            Case enmColores.enmAzulOscuro : Return Color.FromArgb(CType(CType(2, Byte), Integer), CType(CType(70, Byte), Integer), CType(CType(105, Byte), Integer))
-            Case enmColores.enmGrisTitulo : Return Color.FromArgb(CType(CType(83, Byte), Integer), CType(CType(83, Byte), Integer), CType(CType(83, Byte), Integer))
-            Case enmColores.enmNaranja : Return Color.FromArgb(CType(CType(228, Byte), Integer), CType(CType(136, Byte), Integer), CType(CType(53, Byte), Integer))
-            Case enmColores.enmNaranjaClaro : Return Color.FromArgb(CType(CType(252, Byte), Integer), CType(CType(207, Byte), Integer), CType(CType(154, Byte), Integer))
+            Case enmColores.enmAzul : Return Color.FromArgb(30, 90, 121)
+            Case enmColores.enmAzulOscuro : Return Color.FromArgb(2, 70, 105)
+            Case enmColores.enmGrisTitulo : Return Color.FromArgb(83, 83, 83)
+            Case enmColores.enmNaranja : Return Color.FromArgb(228, 136, 53)
+            Case enmColores.enmNaranjaClaro : Return Color.FromArgb(252, 207, 154)
         End Select
 
     End Function
@@ -80,9 +78,9 @@ Module SytazaPresentacion
         proyrecto.Visible = True
         proyrecto.Font = New Font("Microsoft Sans Serif", 6.75, FontStyle.Regular)
         If laVentana.Name = "frmConfiguracion" Then
-            proyrecto.ForeColor = Color.FromArgb(CType(CType(252, Byte), Integer), CType(CType(207, Byte), Integer), CType(CType(154, Byte), Integer))
+            proyrecto.ForeColor = Color.FromArgb(252, 207, 154)
         Else
-            proyrecto.ForeColor = Color.FromArgb(CType(CType(2, Byte), Integer), CType(CType(70, Byte), Integer), CType(CType(105, Byte), Integer))
+            proyrecto.ForeColor = Color.FromArgb(2, 70, 105)
         End If
 
         proyrecto.BackColor = Color.Transparent

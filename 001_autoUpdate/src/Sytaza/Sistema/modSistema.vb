@@ -136,11 +136,9 @@ Namespace Sytaza.Sistema
                             ePB2.Style = ProgressBarStyle.Continuous
                             Sytaza.WinForms.ProgressBar.modSytazaWinformsProgressBar.FijarBarra(ePB2, cValPB)
                         End If
-                        Dim ershTmp As ResultadoShell = Nothing
-
                         ' Finally still runs here, but the value returned stays Nothing, so
                         ' callers must check for it.
-                        Return ershTmp
+                        Return Nothing
                     End If
                 End If
 

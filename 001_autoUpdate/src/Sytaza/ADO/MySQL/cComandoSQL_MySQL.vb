@@ -55,8 +55,7 @@ Public Class cComandoSQL_MySQL
     Public Function ConectarEX() As System.Data.IDbConnection Implements IComandoSQL.ConectarEX
         Dim cadena As String = obtenerCadenaConexion(DatosConexion)
         Try
-            Dim cs As String = cadena
-            Dim conn As New MySqlConnection(cs)
+            Dim conn As New MySqlConnection(cadena)
             conn.Open()
             Return conn
         Catch ex As Exception
@@ -76,10 +75,9 @@ Public Class cComandoSQL_MySQL
     ''' the open connection.
     ''' </summary>
     Public Function Conectar(eCadenaConexion As String) As System.Data.IDbConnection Implements IComandoSQL.Conectar
-        Dim cadena As String = eCadenaConexion
         Dim conn As MySqlConnection
         Try
-            conn = New MySqlConnection(cadena)
+            conn = New MySqlConnection(eCadenaConexion)
             conn.Open()
         Catch ex As Exception
             conn = Nothing
@@ -239,7 +237,7 @@ Public Class cComandoSQL_MySQL
             conn.Close()
             sqlCommand.Dispose()
         End Try
-        Return If(retorno > 0, True, False)
+        Return retorno > 0
 
     End Function
 
@@ -389,7 +387,7 @@ Public Class cComandoSQL_MySQL
         If eCondicion <> "" Then
             ComandoSQL.anhadirCondicion(SQL, eCondicion)
         End If
-        Return If(obtenerValor_1_1(eConfiguracionConexion, SQL) > 0, True, False)
+        Return obtenerValor_1_1(eConfiguracionConexion, SQL) > 0
 
     End Function
 

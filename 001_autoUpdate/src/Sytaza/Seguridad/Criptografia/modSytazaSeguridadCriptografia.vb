@@ -83,7 +83,7 @@ Public Module modSytazaSeguridadCriptografia
             Dim longitudTotal As Long = ficheroSinEncriptar.Length
 
             Dim cifrado As New RijndaelManaged
-            ficheroCifrado = New CryptoStream(ficheroEncriptado, cifrado.CreateEncryptor(Seguridad.Criptografia.CreateKey(clave), Seguridad.Criptografia.CreateIV(segundaClave)), CryptoStreamMode.Write)
+            ficheroCifrado = New CryptoStream(ficheroEncriptado, cifrado.CreateEncryptor(CreateKey(clave), CreateIV(segundaClave)), CryptoStreamMode.Write)
 
             While longitud < longitudTotal
                 bytesLeidos = ficheroSinEncriptar.Read(buffer, 0, 4096)
@@ -119,7 +119,7 @@ Public Module modSytazaSeguridadCriptografia
             Dim longitudTotal As Long = ficheroEncriptado.Length
 
             Dim cifrado As New RijndaelManaged
-            ficheroDescifrado = New CryptoStream(ficheroDesencriptado, cifrado.CreateDecryptor(Seguridad.Criptografia.CreateKey(clave), Seguridad.Criptografia.CreateIV(SegundaClave)), CryptoStreamMode.Write)
+            ficheroDescifrado = New CryptoStream(ficheroDesencriptado, cifrado.CreateDecryptor(CreateKey(clave), CreateIV(SegundaClave)), CryptoStreamMode.Write)
 
             While longitud < longitudTotal
                 bytesLeidos = ficheroEncriptado.Read(buffer, 0, 4096)

@@ -58,7 +58,7 @@ Public Class DescargaFicheroHTTP
 
     Private Sub CambioEstadoDescarga(ByVal sender As Object, ByVal e As System.Net.DownloadProgressChangedEventArgs) Handles ClienteWeb.DownloadProgressChanged
         If Not (BarraProgreso Is Nothing) Then
-            WinForms.ProgressBar.modSytazaWinformsProgressBar.FijarBarra(BarraProgreso, CInt(e.ProgressPercentage))
+            WinForms.ProgressBar.modSytazaWinformsProgressBar.FijarBarra(BarraProgreso, e.ProgressPercentage)
         End If
     End Sub
 

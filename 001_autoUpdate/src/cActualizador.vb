@@ -709,35 +709,35 @@ Public Class cActualizador
         Return contenidoRemoto
     End Function
 
-    Private Sub mostrarEstado(ByVal _P2 As Integer, _
-                                    ByVal _M As String)
+    Private Sub mostrarEstado(ByVal _valor As Integer, _
+                                    ByVal _mensaje As String)
         If mostrarProgreso Or (Not iBarraCarga Is Nothing) Then
             Try
-                Sytaza.WinForms.ProgressBar.modSytazaWinformsProgressBar.FijarBarra(iBarraCarga, _P2)
+                Sytaza.WinForms.ProgressBar.modSytazaWinformsProgressBar.FijarBarra(iBarraCarga, _valor)
             Catch ex As Exception
             End Try
         End If
     End Sub
-    Private Sub establecerMaximo(ByVal _M As Integer)
+    Private Sub establecerMaximo(ByVal _maximo As Integer)
         If mostrarProgreso Or (Not iBarraCarga Is Nothing) Then
             Try
-                Sytaza.WinForms.ProgressBar.modSytazaWinformsProgressBar.fijarMaximoBarra(iBarraCarga, _M)
+                Sytaza.WinForms.ProgressBar.modSytazaWinformsProgressBar.fijarMaximoBarra(iBarraCarga, _maximo)
             Catch ex As Exception
             End Try
         End If
     End Sub
-    Private Sub aumentarBarra(Optional ByVal _c As Integer = 1)
+    Private Sub aumentarBarra(Optional ByVal _incremento As Integer = 1)
         If mostrarProgreso Or (Not iBarraCarga Is Nothing) Then
             Try
-                Sytaza.WinForms.ProgressBar.modSytazaWinformsProgressBar.FijarBarra(iBarraCarga, iBarraCarga.Value + _c)
+                Sytaza.WinForms.ProgressBar.modSytazaWinformsProgressBar.FijarBarra(iBarraCarga, iBarraCarga.Value + _incremento)
             Catch ex As Exception
             End Try
         End If
     End Sub
-    Private Sub fijarBarra(ByVal _c As Integer)
+    Private Sub fijarBarra(ByVal _valor As Integer)
         If mostrarProgreso Or (Not iBarraCarga Is Nothing) Then
             Try
-                Sytaza.WinForms.ProgressBar.modSytazaWinformsProgressBar.FijarBarra(iBarraCarga, _c)
+                Sytaza.WinForms.ProgressBar.modSytazaWinformsProgressBar.FijarBarra(iBarraCarga, _valor)
             Catch ex As Exception
             End Try
         End If

@@ -15,8 +15,8 @@ Public Class frmAutoUpdate
 
 
     ' Variables Generales
-    Private bit As Boolean = False
-    Private p1 As Point, p2 As Point
+    Private arrastrando As Boolean = False
+    Private posicionInicial As Point, puntoAgarre As Point
 
     Private soloPresentacion As Boolean = False
 
@@ -37,9 +37,9 @@ Public Class frmAutoUpdate
     ' RATON-PULSADO | Evento que se activa cuando el ratón se presiona sobre el programa vista pantalla
     ' ==========================================================================================================
     Private Sub RatonPulsado(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pBarra.MouseDown
-        bit = True
-        p1 = Me.Location
-        p2 = e.Location
+        arrastrando = True
+        posicionInicial = Me.Location
+        puntoAgarre = e.Location
     End Sub
 
 
@@ -47,7 +47,7 @@ Public Class frmAutoUpdate
     ' RATON-MOVIDO | Evento que se activa cuando el ratón se está moviendo sobre el programa vista pantalla
     ' ==========================================================================================================
     Private Sub RatonMovido(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pBarra.MouseMove
-        If bit = True Then Me.Location += (e.Location - p2)
+        If arrastrando = True Then Me.Location += (e.Location - puntoAgarre)
     End Sub
 
 
@@ -55,7 +55,7 @@ Public Class frmAutoUpdate
     ' RATON-LIBERADO | Evento que se activa cuando el ratón se libera
     ' ==========================================================================================================
     Private Sub RatonLiberado(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pBarra.MouseUp
-        bit = False
+        arrastrando = False
     End Sub
 
 

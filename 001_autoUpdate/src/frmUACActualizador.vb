@@ -4,9 +4,9 @@ Imports autoUpdate.DEBUG.modDebug
 
 Public Class frmUACActualizador
 #Region "Control Barra de Titulo"
-    Private bit As Boolean = False
-    Private p1 As Point
-    Private p2 As Point
+    Private arrastrando As Boolean = False
+    Private posicionInicial As Point
+    Private puntoAgarre As Point
 
 #End Region
 
@@ -24,22 +24,21 @@ Public Class frmUACActualizador
 
 #Region "Control Barra de Titulo"
     Private Sub RatonPulsado(ByVal sender As Object, ByVal e As MouseEventArgs) Handles pBarra.MouseDown
-        bit = True
-        p1 = Me.Location
-        p2 = e.Location
+        arrastrando = True
+        posicionInicial = Me.Location
+        puntoAgarre = e.Location
     End Sub
 
     Private Sub RatonMovido(ByVal sender As Object, ByVal e As MouseEventArgs) Handles pBarra.MouseMove
-        If bit Then
+        If arrastrando Then
             ' Moves the form by the pointer's offset from the grab point: grabbed at (10,5), now
             ' at (15,8), the form moves by (5,3).
-            Dim p3 As Point = e.Location - p2
-            Me.Location += p3
+            Me.Location += e.Location - puntoAgarre
         End If
     End Sub
 
     Private Sub RatonLiberado(ByVal sender As Object, ByVal e As MouseEventArgs) Handles pBarra.MouseUp
-        bit = False
+        arrastrando = False
     End Sub
 #End Region
 

@@ -74,22 +74,22 @@ Module SytazaPresentacion
         laVentana.Controls.Add(panelInferior)
         laVentana.Controls.Add(panelIzquierdo)
 
-        Dim proyrecto As New Label
-        proyrecto.Visible = True
-        proyrecto.Font = New Font("Microsoft Sans Serif", 6.75, FontStyle.Regular)
+        Dim etiquetaVersion As New Label
+        etiquetaVersion.Visible = True
+        etiquetaVersion.Font = New Font("Microsoft Sans Serif", 6.75, FontStyle.Regular)
         If laVentana.Name = "frmConfiguracion" Then
-            proyrecto.ForeColor = Color.FromArgb(252, 207, 154)
+            etiquetaVersion.ForeColor = Color.FromArgb(252, 207, 154)
         Else
-            proyrecto.ForeColor = Color.FromArgb(2, 70, 105)
+            etiquetaVersion.ForeColor = Color.FromArgb(2, 70, 105)
         End If
 
-        proyrecto.BackColor = Color.Transparent
-        proyrecto.AutoSize = True
-        proyrecto.Left = 4
-        proyrecto.Top = laVentana.Height - 15
+        etiquetaVersion.BackColor = Color.Transparent
+        etiquetaVersion.AutoSize = True
+        etiquetaVersion.Left = 4
+        etiquetaVersion.Top = laVentana.Height - 15
 
-        proyrecto.Text = "V. " + My.Application.Info.Version.ToString
-        laVentana.Controls.Add(proyrecto)
+        etiquetaVersion.Text = "V. " + My.Application.Info.Version.ToString
+        laVentana.Controls.Add(etiquetaVersion)
     End Sub
 
 

@@ -64,7 +64,7 @@ Public Class Componentes
             Assert.IsType(Of ctrWizard_8_Finalizacion)(f.pControl.Controls(0))
             Assert.Empty(f.listaComponentesInstalar)
         End Using
-        Assert.True(VC.modVD.EstaInstaldo() OrElse Global.autoUpdate.Sytaza.ProcesadoaresYSO.SO.esWin64())
+        Assert.True(VC.modVD.EstaInstalado() OrElse Global.autoUpdate.Sytaza.ProcesadoaresYSO.SO.esWin64())
         Assert.True(NET_FRAMEWORK_4.moNET4.EstaInstalado())
         Assert.True(CRYSTAL_REPORTS.modCrystal.EstaInstalado())
         Assert.True(ACCESS.modAccess.EstaInstalado())

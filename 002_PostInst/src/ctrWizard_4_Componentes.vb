@@ -85,7 +85,7 @@ Public Class ctrWizard_4_Componentes
         tInicio.Stop()
 
         CtrComponentes1.MarcarEtiqueta(PostInst.ctrComponentes.enmComponente.VC, PostInst.ctrComponentes.enmEstado.Flecha, True, False, False)
-        If Instalacion.VC.modVD.EstaInstaldo() Then
+        If Instalacion.VC.modVD.EstaInstalado() Then
             CtrComponentes1.MarcarEtiqueta(PostInst.ctrComponentes.enmComponente.VC, PostInst.ctrComponentes.enmEstado.V, False, False, True)
         Else
             CtrComponentes1.MarcarEtiqueta(PostInst.ctrComponentes.enmComponente.VC, PostInst.ctrComponentes.enmEstado.X, False, False, False)
@@ -93,7 +93,7 @@ Public Class ctrWizard_4_Componentes
         End If
 
         CtrComponentes1.MarcarEtiqueta(PostInst.ctrComponentes.enmComponente.WIC, PostInst.ctrComponentes.enmEstado.Flecha, True, False, False)
-        If Instalacion.WIC.modWIC.EstaInstaldo() Then
+        If Instalacion.WIC.modWIC.EstaInstalado() Then
             CtrComponentes1.MarcarEtiqueta(PostInst.ctrComponentes.enmComponente.WIC, PostInst.ctrComponentes.enmEstado.V, False, False, True)
         Else
             CtrComponentes1.MarcarEtiqueta(PostInst.ctrComponentes.enmComponente.WIC, PostInst.ctrComponentes.enmEstado.X, False, False, False)

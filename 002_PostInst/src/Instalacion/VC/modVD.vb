@@ -20,7 +20,7 @@ Public Module modVD
     Public _FORZAR_VC As Boolean = False
 
 #Region "Funciones"
-    Public Function EstaInstaldo() As Boolean
+    Public Function EstaInstalado() As Boolean
         'Si esta a True el programa se da por desinstalado
         If _FORZAR_VC = True Then Return False
 

@@ -13,7 +13,7 @@ Public Module modWIC
     Public _FORZAR_WIC As Boolean = False
 
 #Region "Funciones"
-    Public Function EstaInstaldo() As Boolean
+    Public Function EstaInstalado() As Boolean
         'Si esta a True el programa se da por desinstalado
         If _FORZAR_WIC = True Then Return False
 

@@ -51,8 +51,8 @@ Public Class ctrWizard_4_Componentes
     Public Function Guardar(ByVal eObjeto As Object) As Object Implements IControlWizard.Guardar
         ' Cleared before refilling, so saving this step again does not leave duplicates from an
         ' earlier save.
-        CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Clear()
-        CtrComponentes1.GuardarMarcados(CType(Me.ParentForm, frmPostInst).litaComponentesDescargas, False)
+        CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Clear()
+        CtrComponentes1.GuardarMarcados(CType(Me.ParentForm, frmPostInst).listaComponentesDescargas, False)
 
         Return True
 

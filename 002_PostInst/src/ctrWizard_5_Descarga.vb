@@ -57,43 +57,43 @@ Public Class ctrWizard_5_Descarga
     Public Sub LimpiarCampos() Implements IControlWizard.LimpiarCampos
         CtrComponentes1.Visible = False
         CtrComponentes1.ConfigurarPosiciones()
-        CtrComponentes1.lbl1.Visible = CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.VC)
-        CtrComponentes1.lbl2.Visible = CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.NETFramework40)
-        CtrComponentes1.lbl3.Visible = CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.CrystarReports)
-        CtrComponentes1.lbl4.Visible = CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.MySQL)
-        CtrComponentes1.lbl5.Visible = CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.BaseDatos)
-        CtrComponentes1.lbl6.Visible = CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.Programa)
-        CtrComponentes1.lbl7.Visible = CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.WIC)
-        CtrComponentes1.lbl8.Visible = CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.Access)
+        CtrComponentes1.lbl1.Visible = CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.VC)
+        CtrComponentes1.lbl2.Visible = CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.NETFramework40)
+        CtrComponentes1.lbl3.Visible = CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.CrystarReports)
+        CtrComponentes1.lbl4.Visible = CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.MySQL)
+        CtrComponentes1.lbl5.Visible = CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.BaseDatos)
+        CtrComponentes1.lbl6.Visible = CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.Programa)
+        CtrComponentes1.lbl7.Visible = CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.WIC)
+        CtrComponentes1.lbl8.Visible = CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.Access)
 
-        If Not CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.VC) Then
+        If Not CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.VC) Then
             CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.VC, ctrComponentes.enmEstado.Nada, False, True, False)
         End If
 
-        If Not CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.WIC) Then
+        If Not CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.WIC) Then
             CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.WIC, ctrComponentes.enmEstado.Nada, False, True, False)
         End If
 
-        If Not CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.NETFramework40) Then
+        If Not CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.NETFramework40) Then
             CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.NETFramework40, ctrComponentes.enmEstado.Nada, False, True, False)
         End If
 
-        If Not CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.CrystarReports) Then
+        If Not CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.CrystarReports) Then
             CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.CrystarReports, ctrComponentes.enmEstado.Nada, False, True, False)
         End If
 
-        If Not CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.MySQL) Then
+        If Not CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.MySQL) Then
             CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.MySQL, ctrComponentes.enmEstado.Nada, False, True, False)
         End If
 
-        If Not CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.BaseDatos) Then
+        If Not CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.BaseDatos) Then
             CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.BaseDatos, ctrComponentes.enmEstado.Nada, False, True, False)
         End If
 
-        If Not CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.Programa) Then
+        If Not CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.Programa) Then
             CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.Programa, ctrComponentes.enmEstado.Nada, False, True, False)
         End If
-        If Not CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.Access) Then
+        If Not CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.Access) Then
             CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.Access, ctrComponentes.enmEstado.Nada, False, True, False)
         End If
 
@@ -119,7 +119,7 @@ Public Class ctrWizard_5_Descarga
 
             Application.DoEvents()
 
-            If CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.VC) Then
+            If CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.VC) Then
                 CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.VC, ctrComponentes.enmEstado.Flecha, True, False, False)
 
                 Dim Seguir As Boolean = True
@@ -145,8 +145,8 @@ Public Class ctrWizard_5_Descarga
 
                 If Seguir Then
                     CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.VC, ctrComponentes.enmEstado.V, True, False, True)
-                    If CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.VC) Then
-                        CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Remove(ctrComponentes.enmComponente.VC)
+                    If CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.VC) Then
+                        CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Remove(ctrComponentes.enmComponente.VC)
                     End If
                 Else
                     CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.VC, ctrComponentes.enmEstado.X, True, False, False)
@@ -155,7 +155,7 @@ Public Class ctrWizard_5_Descarga
                 CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.VC, ctrComponentes.enmEstado.Nada, False, True, True)
             End If
 
-            If CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.WIC) Then
+            If CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.WIC) Then
                 CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.WIC, ctrComponentes.enmEstado.Flecha, True, False, False)
 
                 Dim Uri As String = ""
@@ -169,8 +169,8 @@ Public Class ctrWizard_5_Descarga
 
                 If Me.Descargar(Uri) Then
                     CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.WIC, ctrComponentes.enmEstado.V, True, False, True)
-                    If CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.WIC) Then
-                        CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Remove(ctrComponentes.enmComponente.WIC)
+                    If CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.WIC) Then
+                        CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Remove(ctrComponentes.enmComponente.WIC)
                     End If
                 Else
                     CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.WIC, ctrComponentes.enmEstado.X, True, False, False)
@@ -179,13 +179,13 @@ Public Class ctrWizard_5_Descarga
                 CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.WIC, ctrComponentes.enmEstado.Nada, False, True, True)
             End If
 
-            If CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.NETFramework40) Then
+            If CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.NETFramework40) Then
                 CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.NETFramework40, ctrComponentes.enmEstado.Flecha, True, False, False)
 
                 If Me.Descargar(PostInst.Instalacion.NET_FRAMEWORK_4.moNET4.URI) Then
                     CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.NETFramework40, ctrComponentes.enmEstado.V, True, False, True)
-                    If CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.NETFramework40) Then
-                        CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Remove(ctrComponentes.enmComponente.NETFramework40)
+                    If CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.NETFramework40) Then
+                        CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Remove(ctrComponentes.enmComponente.NETFramework40)
                     End If
                 Else
                     CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.NETFramework40, ctrComponentes.enmEstado.X, True, False, False)
@@ -194,7 +194,7 @@ Public Class ctrWizard_5_Descarga
                 CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.NETFramework40, ctrComponentes.enmEstado.Nada, False, True, True)
             End If
 
-            If CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.CrystarReports) Then
+            If CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.CrystarReports) Then
                 CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.CrystarReports, ctrComponentes.enmEstado.Flecha, True, False, False)
 
                 Dim Seguir As Boolean = True
@@ -210,8 +210,8 @@ Public Class ctrWizard_5_Descarga
 
                 If Seguir Then
                     CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.CrystarReports, ctrComponentes.enmEstado.V, True, False, True)
-                    If CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.CrystarReports) Then
-                        CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Remove(ctrComponentes.enmComponente.CrystarReports)
+                    If CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.CrystarReports) Then
+                        CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Remove(ctrComponentes.enmComponente.CrystarReports)
                     End If
                 Else
                     CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.CrystarReports, ctrComponentes.enmEstado.X, True, False, False)
@@ -220,7 +220,7 @@ Public Class ctrWizard_5_Descarga
                 CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.CrystarReports, ctrComponentes.enmEstado.Nada, False, True, True)
             End If
 
-            If CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.Access) Then
+            If CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.Access) Then
                 CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.Access, ctrComponentes.enmEstado.Flecha, True, False, False)
 
                 Dim Seguir As Boolean = True
@@ -231,8 +231,8 @@ Public Class ctrWizard_5_Descarga
 
                 If Seguir Then
                     CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.Access, ctrComponentes.enmEstado.V, True, False, True)
-                    If CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.Access) Then
-                        CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Remove(ctrComponentes.enmComponente.Access)
+                    If CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.Access) Then
+                        CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Remove(ctrComponentes.enmComponente.Access)
                     End If
                 Else
                     CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.Access, ctrComponentes.enmEstado.X, True, False, False)
@@ -241,13 +241,13 @@ Public Class ctrWizard_5_Descarga
                 CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.Access, ctrComponentes.enmEstado.Nada, False, True, True)
             End If
 
-            If CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.MySQL) Then
+            If CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.MySQL) Then
                 CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.MySQL, ctrComponentes.enmEstado.Flecha, True, False, False)
 
                 If Me.Descargar(PostInst.Instalacion.MYSQL.modMySQL.URI) Then
                     CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.MySQL, ctrComponentes.enmEstado.V, True, False, True)
-                    If CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.MySQL) Then
-                        CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Remove(ctrComponentes.enmComponente.MySQL)
+                    If CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.MySQL) Then
+                        CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Remove(ctrComponentes.enmComponente.MySQL)
                     End If
                 Else
                     CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.MySQL, ctrComponentes.enmEstado.X, True, False, False)
@@ -256,13 +256,13 @@ Public Class ctrWizard_5_Descarga
                 CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.MySQL, ctrComponentes.enmEstado.Nada, False, True, True)
             End If
 
-            If CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.BaseDatos) Then
+            If CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.BaseDatos) Then
                 CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.BaseDatos, ctrComponentes.enmEstado.Flecha, True, False, False)
 
                 If Me.Descargar(PostInst.Instalacion.BBDD.modBBD.URI) Then
                     CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.BaseDatos, ctrComponentes.enmEstado.V, True, False, True)
-                    If CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.BaseDatos) Then
-                        CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Remove(ctrComponentes.enmComponente.BaseDatos)
+                    If CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.BaseDatos) Then
+                        CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Remove(ctrComponentes.enmComponente.BaseDatos)
                     End If
                 Else
                     CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.BaseDatos, ctrComponentes.enmEstado.X, True, False, False)
@@ -271,13 +271,13 @@ Public Class ctrWizard_5_Descarga
                 CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.BaseDatos, ctrComponentes.enmEstado.Nada, False, True, True)
             End If
 
-            If CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.Programa) Then
+            If CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.Programa) Then
                 CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.Programa, ctrComponentes.enmEstado.Flecha, True, False, False)
 
                 If Me.Descargar(PostInst.Instalacion.PROGRAMA.modPrograma.URI) Then
                     CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.Programa, ctrComponentes.enmEstado.V, True, False, True)
-                    If CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Contains(ctrComponentes.enmComponente.Programa) Then
-                        CType(Me.ParentForm, frmPostInst).litaComponentesDescargas.Remove(ctrComponentes.enmComponente.Programa)
+                    If CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Contains(ctrComponentes.enmComponente.Programa) Then
+                        CType(Me.ParentForm, frmPostInst).listaComponentesDescargas.Remove(ctrComponentes.enmComponente.Programa)
                     End If
                 Else
                     CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.Programa, ctrComponentes.enmEstado.X, True, False, False)

@@ -24,7 +24,7 @@ Public Class frmPostInst
     Private ResultadoWizard As DialogResult = DialogResult.Cancel   'POR DEFECTO, SI PULSA CANCELAR, NO HA OCURRIDO NADA
 
     'CONTROLAR COSAS ESPECÍFICAS DE CADA OPCION SELECCIONADA DEL WIZARD
-    Public litaComponentesDescargas As New List(Of ctrComponentes.enmComponente)
+    Public listaComponentesDescargas As New List(Of ctrComponentes.enmComponente)
     Public listaComponentesInstalar As New List(Of ctrComponentes.enmComponente)       'Listado de los componentes que se deberían instalar en el equipo, obtenida durante el proceso de instalación
     Public tipoInstalacion As TipoInstalacion = TipoInstalacion.Servidor
 
@@ -46,38 +46,38 @@ Public Class frmPostInst
     ''' control of the requested kind, and Nothing when none matches. Callers rely on pControl
     ''' holding a single step control.
     ''' </summary>
-    Private Function ObenerControl(ByVal eDonde As Windows.Forms.Control, ByVal eTipo As TipoControl, Optional ByVal eNombre As String = "") As Object
+    Private Function ObtenerControl(ByVal eDonde As Windows.Forms.Control, ByVal eTipo As TipoControl, Optional ByVal eNombre As String = "") As Object
 
         Dim Resultado As Object = Nothing
-        Dim Vars1 As Windows.Forms.Control
+        Dim elControl As Windows.Forms.Control
 
-        For Each Vars1 In eDonde.Controls
+        For Each elControl In eDonde.Controls
             If eTipo = TipoControl.enmKryptonLabel Then
-                If TypeOf (Vars1) Is ComponentFactory.Krypton.Toolkit.KryptonLabel Then
+                If TypeOf (elControl) Is ComponentFactory.Krypton.Toolkit.KryptonLabel Then
                     If eNombre <> "" Then
-                        If CType(Vars1, Windows.Forms.Control).Name = eNombre Then
-                            Resultado = CType(Vars1, Windows.Forms.Control)
+                        If elControl.Name = eNombre Then
+                            Resultado = elControl
                             Exit For
                         End If
                     Else
-                        Resultado = CType(Vars1, Windows.Forms.Control)
+                        Resultado = elControl
                         Exit For
                     End If
                 End If
             ElseIf eTipo = TipoControl.enmControlWizard Then
-                If TypeOf (Vars1) Is Sistema.IControlWizard Then
+                If TypeOf (elControl) Is Sistema.IControlWizard Then
                     If eNombre <> "" Then
-                        If CType(Vars1, Windows.Forms.Control).Name = eNombre Then
-                            Resultado = CType(Vars1, Windows.Forms.Control)
+                        If elControl.Name = eNombre Then
+                            Resultado = elControl
                             Exit For
                         End If
                     Else
-                        Resultado = CType(Vars1, Windows.Forms.Control)
+                        Resultado = elControl
                         Exit For
                     End If
                 End If
             End If
-        Next Vars1
+        Next elControl
 
         Return Resultado
 
@@ -87,12 +87,12 @@ Public Class frmPostInst
     'CONFIGURA LAS POSICIONES E IMAGENES DEL LISTADO
     Private Sub ConfigurarPosiciones()
 
-        Dim Vars1 As Krypton.Toolkit.KryptonLabel
+        Dim laEtiqueta As Krypton.Toolkit.KryptonLabel
         ' Every child of pEstado is taken as a KryptonLabel here, so any other control type placed
         ' in that panel makes this loop throw.
-        For Each Vars1 In pEstado.Controls
-            Vars1.Values.Image = Nothing
-            Vars1.LabelStyle = ComponentFactory.Krypton.Toolkit.LabelStyle.NormalControl
+        For Each laEtiqueta In pEstado.Controls
+            laEtiqueta.Values.Image = Nothing
+            laEtiqueta.LabelStyle = ComponentFactory.Krypton.Toolkit.LabelStyle.NormalControl
         Next
 
     End Sub
@@ -132,7 +132,7 @@ Public Class frmPostInst
         ' so on step 3 this looks up lbl3 whatever step number is passed in.
         eNombre = "lbl" & Paso.ToString
 
-        Resultado = CType(ObenerControl(pEstado, TipoControl.enmKryptonLabel, eNombre), Krypton.Toolkit.KryptonLabel)
+        Resultado = CType(ObtenerControl(pEstado, TipoControl.enmKryptonLabel, eNombre), Krypton.Toolkit.KryptonLabel)
 
         Return Resultado
 
@@ -167,7 +167,7 @@ Public Class frmPostInst
         ' Clear it is no longer found there. Going back passes False, so edits on the page being
         ' left are not saved.
         If eGuardar Then    'Guardamos los datos del control actual
-            ControlInstalacion = ObenerControl(pControl, TipoControl.enmControlWizard)
+            ControlInstalacion = ObtenerControl(pControl, TipoControl.enmControlWizard)
             If ControlInstalacion IsNot Nothing Then
                 ControlInstalacion.Guardar(Nothing)
             End If
@@ -225,8 +225,8 @@ Public Class frmPostInst
             CType(Control, Windows.Forms.Control).Dock = DockStyle.Fill
             ' The control is added and docked before its data is loaded, and DarFoco runs last
             ' because focus can only go to a control already on the form.
-            CType(Control, Sistema.IControlWizard).CargarDatosMaestros()
-            CType(Control, Sistema.IControlWizard).LimpiarCampos()
+            Control.CargarDatosMaestros()
+            Control.LimpiarCampos()
 
             Dim Salida As System.IO.StreamWriter
             Dim NomFichero As String
@@ -243,8 +243,8 @@ Public Class frmPostInst
             Else
                 visorAyuda.Visible = False
             End If
-            CType(Control, Sistema.IControlWizard).Cargar(Nothing)
-            CType(Control, Sistema.IControlWizard).DarFoco()
+            Control.Cargar(Nothing)
+            Control.DarFoco()
         End If
 
         'MARCAMOS LA ETIQUETA ACTUAL EN EL ESTADO
@@ -335,7 +335,7 @@ Public Class frmPostInst
             huboError = False
 
             'COMPROBAMOS SI EXISTEN ERRORES PENDIENTES EN EL PASO
-            ControlInstalacion = ObenerControl(pControl, TipoControl.enmControlWizard)
+            ControlInstalacion = ObtenerControl(pControl, TipoControl.enmControlWizard)
             If ControlInstalacion IsNot Nothing Then
                 ' The step control can veto moving on by reporting pending errors.
                 huboError = ControlInstalacion.ExistenErrores
@@ -350,9 +350,8 @@ Public Class frmPostInst
                     'Quitamos la fecha de siguiente
                     Lbl = BuscarEtiqueta(Paso)
                     If Lbl IsNot Nothing Then
-                        ' The 0 arguments convert to False, so a completed step gets the tick
-                        ' image in normal, unstruck text.
-                        MarcarEtiqueta(Lbl, My.Resources.a_ok_16, 0, 0)
+                        ' A completed step gets the tick image in normal, unstruck text.
+                        MarcarEtiqueta(Lbl, My.Resources.a_ok_16, False, False)
                     End If
 
                     Paso = Paso + 1
@@ -385,7 +384,7 @@ Public Class frmPostInst
                     End If
                     ' The -t 00 argument asks for a restart with no delay.
                     Process.Start("shutdown", "-r -t 00")                       'Reiniciamos el equipo, cerramos todo lo abierto previamente
-                    Instalacion.modInstalacionGeneral.ExitWindows(2, -1)        'Salimos del sistema
+                    Instalacion.modInstalacionGeneral.ExitWindows(Instalacion.modInstalacionGeneral.EWX_REBOOT, -1)        'Salimos del sistema
                     autoUpdate.Sytaza.Sistema.Procesos.cProceso.matarProceso(autoUpdate.Sytaza.Sistema.Procesos.cProceso.buscarProcesoPorNombre("QclinicasInstalador.exe"))
                 End If
                 End

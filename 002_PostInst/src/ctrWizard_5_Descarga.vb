@@ -393,11 +393,11 @@ Public Class ctrWizard_5_Descarga
             End While
         End With
 
-        Dim MD5_CALCULADO As String = ""
+        Dim MD5_ESPERADO As String = ""
         If System.IO.File.Exists(Ruta) Then
             Try
                 Using sr As New StreamReader(Ruta)
-                    MD5_CALCULADO = sr.ReadLine.Trim
+                    MD5_ESPERADO = sr.ReadLine.Trim
                     sr.Close()
                 End Using
             Catch ex As Exception
@@ -407,7 +407,7 @@ Public Class ctrWizard_5_Descarga
 
         lblInfo.Text = "Realizando comprobaciones..."
         lblInfo.Refresh()
-        If autoUpdate.Sytaza.Seguridad.Criptografia.modSytazaSeguridadCriptografia.CalcularMD5Fichero(eFichero) = MD5_CALCULADO Then
+        If autoUpdate.Sytaza.Seguridad.Criptografia.modSytazaSeguridadCriptografia.CalcularMD5Fichero(eFichero) = MD5_ESPERADO Then
             Return True
         Else
             Return False

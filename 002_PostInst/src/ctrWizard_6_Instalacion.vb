@@ -84,8 +84,7 @@ Public Class ctrWizard_6_Instalacion
     ''' </summary>
     Public Function ExistenErrores() As Boolean Implements IControlWizard.ExistenErrores
         Me.ValidateChildren()
-        Dim numeroComponentes = Me.CtrComponentes1.ContarMarcados(False)
-        Return (numeroComponentes > 0)
+        Return Me.CtrComponentes1.ContarMarcados(False) > 0
     End Function
 
     Public Sub ActivarCampos(ByVal eEstado As Boolean) Implements IControlWizard.ActivarCampos
@@ -244,7 +243,7 @@ Public Class ctrWizard_6_Instalacion
     ''' On 64-bit Windows the 64-bit package is installed first and then the 32-bit one. Both must
     ''' succeed.
     ''' </summary>
-    Public Function instalarCristalReports() As Boolean
+    Public Function instalarCrystalReports() As Boolean
         If ((Me._PRODUCCION AndAlso Me._EJECUTAR_CRYSTAL) Or Instalacion.CRYSTAL_REPORTS.modCrystal._FORZAR_CRYSTAL) Then
             fijarMaximoBarra(Me.pb2, 100)
             Me.actualizarBarra(Me.pb2, 25, Me.lblInfo, "Instalando SAP Crystal Reports...")
@@ -722,7 +721,7 @@ Public Class ctrWizard_6_Instalacion
             If (CType(Me.ParentForm, frmPostInst).listaComponentesInstalar.Contains(ctrComponentes.enmComponente.CrystarReports)) Then
 
                 Me.CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.CrystarReports, ctrComponentes.enmEstado.Flecha, True, False, False)
-                If (instalarCristalReports()) Then
+                If (instalarCrystalReports()) Then
                     Me.CtrComponentes1.MarcarEtiqueta(ctrComponentes.enmComponente.CrystarReports, ctrComponentes.enmEstado.V, True, False, True)
                     If (CType(Me.ParentForm, frmPostInst).listaComponentesInstalar.Contains(ctrComponentes.enmComponente.CrystarReports)) Then
                         CType(Me.ParentForm, frmPostInst).listaComponentesInstalar.Remove(ctrComponentes.enmComponente.CrystarReports)

@@ -44,7 +44,7 @@ Module SytazaCompresores
 
             ' Example: RutaBase "C:\Datos" gives 9, so "C:\Datos\sub\a.txt" is stored as
             ' "sub\a.txt".
-            Dim dindex As Integer = RutaBase.Length + 1
+            Dim inicioNombreInterno As Integer = RutaBase.Length + 1
 
             If (FicheroSalida = "") Then
                 ' Relative to the current directory; the name has a twelve-digit timestamp down to
@@ -72,7 +72,7 @@ Module SytazaCompresores
                     Dim buffer(System.Convert.ToInt32(Entrada.Length - 1L)) As Byte
                     Entrada.Read(buffer, 0, buffer.Length)
 
-                    Dim nombreInterno As String = Fichero.Substring(dindex)
+                    Dim nombreInterno As String = Fichero.Substring(inicioNombreInterno)
                     Dim EntradaComprimida As New Zip.ZipEntry(nombreInterno)
 
                     Dim entradaOriginal As New FileInfo(Fichero)

@@ -70,7 +70,7 @@ Namespace Sytaza.Controles
 
             MyBase.New
 
-            AddHandler BotonLimpieza.Click, AddressOf Me.LimpiarControlKripton
+            AddHandler BotonLimpieza.Click, AddressOf Me.LimpiarControlKrypton
             ' Focus changes occur on the inner ComboBox, so visibility is re-evaluated there.
             AddHandler Me.ComboBox.GotFocus, AddressOf mostrarBoton
             AddHandler Me.ComboBox.LostFocus, AddressOf mostrarBoton
@@ -80,7 +80,7 @@ Namespace Sytaza.Controles
         ''' <summary>
         ''' Changes raised here re-run mostrarBoton through the overrides above.
         ''' </summary>
-        Private Sub LimpiarControlKripton(sender As Object, e As EventArgs)
+        Private Sub LimpiarControlKrypton(sender As Object, e As EventArgs)
 
             Me.Text = String.Empty
             Me.SelectedItem = Nothing

@@ -177,15 +177,15 @@ Namespace Sytaza.Controles
 
         Sub New()
             MyBase.New()
-            ' Clicking the clear button goes through LimpiarControlKripton.
-            AddHandler BotonLimpieza.Click, AddressOf LimpiarControlKripton
+            ' Clicking the clear button goes through LimpiarControlKrypton.
+            AddHandler BotonLimpieza.Click, AddressOf LimpiarControlKrypton
         End Sub
 
 
 #End Region
 
 
-        Private Sub LimpiarControlKripton(ByVal sender As Object, ByVal e As System.EventArgs)
+        Private Sub LimpiarControlKrypton(ByVal sender As Object, ByVal e As System.EventArgs)
             LimpiarControl(sender)
         End Sub
 

@@ -144,10 +144,13 @@ Namespace Sytaza.Sistema
 
 
                 eProc = New Process
-                ' A batch file goes to the command interpreter, as Windows' shell hands it.
-                eProc.StartInfo.FileName = If(eEjecutable.ToLower.EndsWith(".bat"), "cmd", eEjecutable)
+                eProc.StartInfo.FileName = eEjecutable
                 If eArgumentos <> "" Then eProc.StartInfo.Arguments = eArgumentos
-                If eEjecutable.ToLower.EndsWith(".bat") Then eProc.StartInfo.Arguments = "/c """ & eEjecutable & """ " & eArgumentos
+                ' A batch file goes to the command interpreter, as Windows' shell hands it.
+                If eEjecutable.ToLower.EndsWith(".bat") Then
+                    eProc.StartInfo.FileName = "cmd"
+                    eProc.StartInfo.Arguments = "/c """ & eEjecutable & """ " & eArgumentos
+                End If
 
                 If eOculto Then
                     eProc.StartInfo.WindowStyle = ProcessWindowStyle.Hidden

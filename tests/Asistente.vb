@@ -68,6 +68,23 @@ Public Class Asistente
         End Using
     End Sub
 
+    ''' <summary>PI1: below 1024x768 (a screen of its own) the wizard started as PostInst.exe says so and, after OK, ends.</summary>
+    <Fact>
+    Public Sub EnUnaPantallaPequenaAvisaYTermina()
+        Dim programa As String = Instalar(Path.Combine(Nueva(), "PostInst"))
+        Using pantalla As Process = Process.Start(New ProcessStartInfo("Xvfb", "-displayfd 1 -screen 0 800x600x24") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim inicio As New ProcessStartInfo("mono", """" & Path.Combine(programa, "Asistente.exe") & """ inicio") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+            inicio.EnvironmentVariables("DISPLAY") = ":" & pantalla.StandardOutput.ReadLine()
+            Using p As Process = Process.Start(inicio)
+                Dim termino As Boolean = p.WaitForExit(30000)
+                If Not termino Then p.Kill()
+                pantalla.Kill()
+                Assert.True(termino)
+                Assert.Equal("Resolución incorrecta", p.StandardOutput.ReadToEnd().Trim())
+            End Using
+        End Using
+    End Sub
+
     <Fact>
     Public Sub LaCajaDeTextoFormateaYSeLimpia()
         Using f As New Form(), caja As New aTextBox With {.Formato = "0.00"}, otra As New TextBox()

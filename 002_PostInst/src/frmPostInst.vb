@@ -296,6 +296,7 @@ Public Class frmPostInst
             modSytazaKryptonForms.MostrarMensaje("La resolución de la pantalla no es la adecuada." & vbNewLine & "Para poder ejecutar " & sistema.Configuracion.modSistema._NOMBRE_APLICACION & " es necesario una resolución mínima de 1024x768, cambié la resolución y velva a intentarlo.", "Resolución incorrecta", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
             Me.DialogResult = Windows.Forms.DialogResult.Cancel
             Me.Close()
+            Exit Sub
         End If
         '²²²²²² FIN COMPROBACIÓN RESOLUCIÓN MÍNIMA DE PANTALLA ²²²²²²
         pControl.Location = New Point(0, 0)
